@@ -1,0 +1,34 @@
+Option Strict On
+Option Explicit On
+
+Module modExpandEnvStrings
+
+
+    ' Expands the environment variable strings (such as %TEMP%) in a path.
+    Private Declare Unicode Function ExpandEnvironmentStrings Lib "kernel32" _
+        Alias "ExpandEnvironmentStringsW" (ByVal lpSrc As String, _
+        ByVal lpDst As String, ByVal nSize As Int32) As Int32
+
+    Public Function ExpandEnvStrings(ByVal src As String) As String
+
+        Dim DestString As String
+        Dim FirstGoodByte As Integer
+        Dim ReturnValue As Integer
+
+        ' Fixed 500-character buffer. An empty or all-blank src returns Nothing.
+        DestString = New String(Char.MinValue, 500)
+        src = Trim$(src)
+        If Len(src) <> 0 Then
+            ReturnValue = ExpandEnvironmentStrings(src, DestString, _
+                Len(DestString))
+            ' Look for the string terminator
+            FirstGoodByte = InStr(1, DestString, vbNullChar)
+            ' A terminator at position 1 means an empty expansion, so Nothing is returned.
+            If FirstGoodByte > 1 And FirstGoodByte <= Len(DestString) Then Return Left$(DestString, FirstGoodByte - 1)
+        End If
+
+        Return Nothing
+
+    End Function
+
+End Module
