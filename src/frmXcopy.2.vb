@@ -116,6 +116,9 @@ Partial Friend Class frmXcopy
             End If
         Next Idx
 
+        AppPath = GetAppPath()
+        AviFile = AddSlash(AppPath) & "FILECOPY.avi"
+
         CmdLine = VB.Trim$(Command())
         If Len(CmdLine) Then
             ' Arguments that do not start with "/" are shown the help instead of being parsed.
@@ -130,10 +133,8 @@ Partial Friend Class frmXcopy
             CmdLineMode = True
         End If
 
-        AppPath = GetAppPath()
         ' The animation is written out from resources only when it is absent. It is deleted on
         ' close whether or not this run created it.
-        AviFile = AddSlash(AppPath) & "FILECOPY.avi"
         If Not IO.File.Exists(AviFile) Then
             FS = New System.IO.FileStream(AviFile, IO.FileMode.Create)
             With FS

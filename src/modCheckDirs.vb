@@ -76,9 +76,9 @@ Module modCheckDirs
         Dim nFileSizeLow As Integer
         Dim dwReserved0 As Integer
         Dim dwReserved1 As Integer
-        <VBFixedString(MAX_PATH)> _
+        <VBFixedString(MAX_PATH), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=MAX_PATH)> _
         Dim cFileName() As Char
-        <VBFixedString(14)> _
+        <VBFixedString(14), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=14)> _
         Dim cAlternate() As Char
     End Structure
 

@@ -1,0 +1,63 @@
+' What the tests share: the program's main window as the program creates it, the answers that the
+' Windows stand-in reads for its dialogs, and what those dialogs showed.
+Friend Module Helpers
+
+    Private Declare Function open Lib "libc" (ByVal Path As String, ByVal Flags As Integer, ByVal Mode As Integer) As Integer
+    Private Declare Function dup2 Lib "libc" (ByVal OldFd As Integer, ByVal NewFd As Integer) As Integer
+    Private Declare Function close Lib "libc" (ByVal Fd As Integer) As Integer
+
+    Private ReadOnly ShownFile As String = Path.GetTempFileName()
+
+    ' The dialogs and message boxes to come are answered with these lines, in order; one with no
+    ' line left takes its first button or cancels.
+    Sub Answer(ParamArray Lines() As String)
+        Dim InputFile As String = Path.GetTempFileName()
+        File.WriteAllText(InputFile, String.Join(vbLf, Lines) & vbLf)
+        Redirect(InputFile, 0, 0)
+        Redirect(ShownFile, &H241, 2) ' O_WRONLY | O_CREAT | O_TRUNC
+    End Sub
+
+    ' What the dialogs have shown since the last Answer.
+    Function Shown() As String
+        Return File.ReadAllText(ShownFile)
+    End Function
+
+    Private Sub Redirect(ByVal FileName As String, ByVal Flags As Integer, ByVal Fd As Integer)
+        Dim Opened As Integer = open(FileName, Flags, &O644)
+        dup2(Opened, Fd)
+        close(Opened)
+    End Sub
+
+    ' The main window as the program's code reaches it, opened with no saved history.
+    Function OpenWindow() As iXCopy.frmXcopy
+        SaveSetting("iXCopy", "Settings", "HistCnt", "0")
+        Dim Window As iXCopy.frmXcopy = iXCopy.My.MyProject.Forms.frmXcopy
+        Window.Show()
+        Pump()
+        Return Window
+    End Function
+
+    Sub Pump()
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
+    ' A new folder tree: each name is a file with its own name as content, or a folder when it
+    ' ends in "/".
+    Function Tree(ParamArray Names() As String) As String
+        Dim Root As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(Root)
+        For Each Name As String In Names
+            If Name.EndsWith("/") Then
+                Directory.CreateDirectory(Path.Combine(Root, Name))
+            Else
+                Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Root, Name)))
+                File.WriteAllText(Path.Combine(Root, Name), Name)
+            End If
+        Next
+        Return Root
+    End Function
+
+End Module
