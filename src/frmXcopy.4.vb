@@ -67,7 +67,8 @@ Partial Friend Class frmXcopy
     Private Sub cboRecent_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboRecent.SelectedIndexChanged
         Dim Itm As String
         If Not FormLoaded Then Exit Sub
-        If Checking Then Exit Sub
+        ' Mono also raises this with no selection when the selected entry is removed or cleared.
+        If Checking OrElse cboRecent.SelectedIndex < 0 Then Exit Sub
         Checking = True
         With cboRecent
             Itm = .Items.Item(.SelectedIndex).ToString

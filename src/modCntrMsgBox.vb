@@ -151,7 +151,7 @@ Module modCntrMsgBox
         ' MessageBox is modal. The hook fires while the box is activated, before this call
         ' returns.
         CntrMsgBox = _
-            MessageBox(FrmhWnd, TextMsg, Title, Buttons)
+            MessageBox(FrmhWnd, TextMsg, If(Title, ""), Buttons)
 
     End Function
 

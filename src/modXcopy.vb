@@ -1115,6 +1115,7 @@ Module modXcopy
                 End If
             End With
         Else 'Register error
+            frmXcopy.ErrCnt += 1
             LogDataAdd("  --Error Copying File to:" & newdst)
             ' A failed file is taken out of TotalFiles so "Files Left" and "of N" still count down
             ' to zero.

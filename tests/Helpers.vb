@@ -44,6 +44,17 @@ Friend Module Helpers
         Next
     End Sub
 
+    ' Fills the window from a command line, as choosing it from the recent configurations does,
+    ' and starts the copy.
+    Sub Run(ByVal Window As iXCopy.frmXcopy, ByVal CmdLine As String, ParamArray Ticks() As CheckBox)
+        Window.cboRecent.Items.Add(CmdLine)
+        Window.cboRecent.SelectedIndex = Window.cboRecent.Items.Count - 1
+        For Each Box As CheckBox In Ticks
+            Box.Checked = True
+        Next
+        Window.cmdXcopy.PerformClick()
+    End Sub
+
     ' A new folder tree: each name is a file with its own name as content, or a folder when it
     ' ends in "/".
     Function Tree(ParamArray Names() As String) As String
@@ -57,7 +68,18 @@ Friend Module Helpers
                 File.WriteAllText(Path.Combine(Root, Name), Name)
             End If
         Next
-        Return Root
+        Return Root.Replace("/", "\")
+    End Function
+
+    ' The files and folders under a tree, as "/"-separated relative names, folders ending in "/".
+    Function Listing(ByVal Root As String) As String
+        Dim Names As New List(Of String)
+        For Each Name As String In Directory.GetFileSystemEntries(Root, "*", SearchOption.AllDirectories)
+            Dim Relative As String = Name.Replace("\", "/").Substring(Root.Length + 1).TrimStart("/"c)
+            Names.Add(If(Directory.Exists(Name), Relative & "/", Relative))
+        Next
+        Names.Sort(StringComparer.Ordinal)
+        Return String.Join(" ", Names)
     End Function
 
 End Module
