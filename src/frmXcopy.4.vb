@@ -131,8 +131,8 @@ DoneTest:
         chkNoEmptyFldrs.Checked = False
         chkCreateDest.Checked = False
         chkExitApp.Checked = False
-        txtTo.Text = "(Folder path to copy out of)"
-        txtFrom.Text = "(Folder path to copy into)"
+        txtTo.Text = "(Folder path to copy into)"
+        txtFrom.Text = "(Folder path to copy out of)"
         txtLogfile.Text = "(Path to write log entries)"
         _imgCheck_0.Image = Nothing
         _imgCheck_1.Image = Nothing

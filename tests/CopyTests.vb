@@ -24,6 +24,14 @@ Public Class CopyTests
         Window.Close()
     End Sub
 
+    <Fact>
+    Sub CommandLineCopiesAndExits()
+        Dim Src As String = Tree("a.txt", "sub/b.txt"), Dst As String = Tree() & "\new", LogFile As String = Tree() & "\copy.log"
+        Launch("/I /C /S=" & Src & " /D=" & Dst & " /L=" & LogFile & " /X")
+        Assert.Equal("a.txt sub/ sub/b.txt", Listing(Dst))
+        Assert.Contains("End XCPY", File.ReadAllText(LogFile))
+    End Sub
+
     ' A source a.txt older at the destination, b.txt as old as there, and c.txt not there yet.
     Private Shared Function Pair(ByRef Dst As String) As String
         Dim Src As String = Tree("a.txt", "b.txt", "c.txt")

@@ -30,7 +30,7 @@ Friend Module Helpers
 
     ' The main window as the program's code reaches it, opened with no saved history.
     Function OpenWindow() As iXCopy.frmXcopy
-        SaveSetting("iXCopy", "Settings", "HistCnt", "0")
+        SaveSetting(iXCopy.My.MyProject.Application.Info.Title, "Settings", "HistCnt", "0")
         Dim Window As iXCopy.frmXcopy = iXCopy.My.MyProject.Forms.frmXcopy
         Window.Show()
         Pump()
@@ -44,16 +44,36 @@ Friend Module Helpers
         Next
     End Sub
 
-    ' Fills the window from a command line, as choosing it from the recent configurations does,
-    ' and starts the copy.
-    Sub Run(ByVal Window As iXCopy.frmXcopy, ByVal CmdLine As String, ParamArray Ticks() As CheckBox)
+    ' Fills the window from a command line, as choosing it from the recent configurations does.
+    Sub Choose(ByVal Window As iXCopy.frmXcopy, ByVal CmdLine As String)
         Window.cboRecent.Items.Add(CmdLine)
         Window.cboRecent.SelectedIndex = Window.cboRecent.Items.Count - 1
+    End Sub
+
+    ' Chooses the command line, ticks the boxes and starts the copy.
+    Sub Run(ByVal Window As iXCopy.frmXcopy, ByVal CmdLine As String, ParamArray Ticks() As CheckBox)
+        Choose(Window, CmdLine)
         For Each Box As CheckBox In Ticks
             Box.Checked = True
         Next
         Window.cmdXcopy.PerformClick()
     End Sub
+
+    ' Starts the program as its own process with these arguments and answers to its dialogs, and
+    ' waits for it to end; gives what its dialogs showed. Mono splits the arguments as a shell
+    ' does, so backslashes are doubled.
+    Function Launch(ByVal Args As String, ParamArray Lines() As String) As String
+        Dim Info As New ProcessStartInfo("mono", """" & GetType(iXCopy.frmXcopy).Assembly.Location & """ " & Args.Replace("\", "\\")) With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardError = True}
+        Using Program As Process = Process.Start(Info)
+            Program.StandardInput.Write(String.Join(vbLf, Lines) & vbLf)
+            Program.StandardInput.Close()
+            Dim Messages As String = Program.StandardError.ReadToEnd()
+            Assert.True(Program.WaitForExit(60000))
+            Assert.Equal(0, Program.ExitCode)
+            Return Messages
+        End Using
+    End Function
 
     ' A new folder tree: each name is a file with its own name as content, or a folder when it
     ' ends in "/".

@@ -1,0 +1,144 @@
+Public Class DialogTests
+
+    <Fact>
+    Sub HelpShowsTheSwitchesAndCloses()
+        Assert.Contains("Command Line Options:", Launch("/H"))
+        Assert.Contains("/H[elp]", Launch("notaswitch"))
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Answer()
+        Window.cmdHelp.PerformClick()
+        Assert.Contains("[MessageBox] iXCopy Help", Shown())
+        Window.Close()
+    End Sub
+
+    <Fact>
+    Sub LogFileIsChosenSavedAndRestored()
+        Dim LogFile As String = Tree() & "\chosen.log"
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Answer(LogFile)
+        Window.cmdLogfile.PerformClick()
+        Assert.Contains("[Open] Select Log File", Shown())
+        Assert.Equal(LogFile, Window.txtLogfile.Text)
+        Answer("")
+        Window.cmdLogfile.PerformClick()
+        Assert.Equal(LogFile, Window.txtLogfile.Text)
+        Window.Close()
+        Window = OpenWindow()
+        While Window.tmrDelay.Enabled
+            Pump()
+        End While
+        Assert.Equal(LogFile, Window.txtLogfile.Text)
+        Window.Close()
+    End Sub
+
+    <Fact>
+    Sub BrowsingFillsFromAndTo()
+        Dim Src As String = Tree(), Dst As String = Tree()
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Answer(Src)
+        Window.cmdBrowseFrom.PerformClick()
+        Assert.Equal(Src, Window.txtFrom.Text)
+        Answer(Dst)
+        Window.cmdBrowseTo.PerformClick()
+        Assert.Contains("[Browse] Select Desintation Path" & vbLf & "Folder: " & Src, Shown())
+        Assert.Equal(Dst, Window.txtTo.Text)
+        Answer("")
+        Window.cmdBrowseTo.PerformClick()
+        Assert.Equal(Dst, Window.txtTo.Text)
+        Window.Close()
+    End Sub
+
+    <Fact>
+    Sub BatchFileGetsOneStartLineAClick()
+        Dim Src As String = Tree(), Dst As String = Tree(), Batch As String = Tree() & "\backup.bat"
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Window.txtFrom.Text = Src
+        Window.txtTo.Text = Dst
+        Answer(Batch)
+        Window.cmdBatch.PerformClick()
+        Dim Args As String = "/S=" & Src & " /D=" & Dst
+        Assert.Contains("Reminder", Shown())
+        Assert.Equal(Args, Window.cboRecent.Items(0).ToString())
+        Dim Lines() As String = File.ReadAllLines(Batch)
+        Assert.Equal(4, Lines.Length)
+        Assert.Equal("@Echo iXCopy Backup Batch file", Lines(0))
+        Assert.Matches("^Start .*\.exe " & Text.RegularExpressions.Regex.Escape(Args) & "$", Lines(2))
+        Assert.Equal("@Exit", Lines(3))
+        Window.chkSubdirs.Checked = True
+        Answer()
+        Window.cmdBatch.PerformClick()
+        Assert.Contains("File So Far:", Shown())
+        Assert.EndsWith("/I " & Args, File.ReadAllLines(Batch)(3))
+        Window.Close()
+    End Sub
+
+    ' An existing batch file is appended to up to its @Exit line, or overwritten.
+    <Fact>
+    Sub ExistingBatchFileIsAppendedOrOverwritten()
+        Dim Src As String = Tree(), Dst As String = Tree(), Batch As String = Tree() & "\backup.bat"
+        File.WriteAllText(Batch, "@Echo old" & vbCrLf & "Start old" & vbCrLf & "@Exit" & vbCrLf & "after" & vbCrLf)
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Window.txtFrom.Text = Src
+        Window.txtTo.Text = Dst
+        Answer(Batch, "No")
+        Window.cmdBatch.PerformClick()
+        Assert.Contains("backup.bat Already Exists" & vbLf & "Batch File 'backup.bat' Already Exists. Overwrite?", Shown())
+        Dim Lines() As String = File.ReadAllLines(Batch)
+        Assert.Equal({"@Echo old", "Start old", Lines(2), "@Exit"}, Lines)
+        Assert.StartsWith("Start ", Lines(2))
+        Window.Close()
+        Window = OpenWindow()
+        Window.txtFrom.Text = Src
+        Window.txtTo.Text = Dst
+        Answer(Batch, "Yes")
+        Window.cmdBatch.PerformClick()
+        Assert.Equal("@Echo iXCopy Backup Batch file", File.ReadAllLines(Batch)(0))
+        Window.Close()
+    End Sub
+
+    <Fact>
+    Sub ViewLogOpensTheLogOfTheRun()
+        Dim Src As String = Tree("a.txt"), Dst As String = Tree(), LogFile As String = Tree() & "\copy.log"
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Answer()
+        Run(Window, "/S=" & Src & " /D=" & Dst & " /L=" & LogFile)
+        Assert.True(Window.btnViewLog.Visible)
+        Window.btnViewLog.PerformClick()
+        Assert.Contains("[ShellExecute] open " & LogFile, Shown())
+        File.Delete(LogFile)
+        Dim ErrorShown As String = Nothing
+        Dim Dismiss As New Timer With {.Interval = 300}
+        AddHandler Dismiss.Tick,
+            Sub()
+                For Each Box As Form In Application.OpenForms
+                    If Box IsNot Window Then ErrorShown = Box.Text : Box.Close() : Dismiss.Stop() : Exit For
+                Next
+            End Sub
+        Dismiss.Start()
+        Window.btnViewLog.PerformClick()
+        Assert.Equal("Error", ErrorShown)
+        Window.Close()
+    End Sub
+
+    ' The window's settings give the command line, which read back gives the same settings.
+    <Fact>
+    Sub CommandLineFormatRoundTrips()
+        Dim Src As String = Tree("a b/"), LogFile As String = Tree() & "\my log.txt"
+        Dim Args As String = "/M /N /O /R /I /E /Y /W /G /F /T /C /X /S=""" & Src & "\a b"" /D=" & Src & "\out/L=""+" & LogFile & """"
+        File.WriteAllText(LogFile, "")
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Choose(Window, Args)
+        Answer()
+        Window.cmdView.PerformClick()
+        Dim CmdLine As String = Clipboard.GetText()
+        Assert.EndsWith(".exe " & Args, CmdLine)
+        Assert.Contains(CmdLine, Shown())
+        Choose(Window, "/P")
+        Assert.Equal("(Folder path to copy out of)", Window.txtFrom.Text)
+        Assert.Equal("(Folder path to copy into)", Window.txtTo.Text)
+        Assert.True(Window.chkPreExisting.Checked)
+        Assert.False(Window.chkNewOnly.Checked)
+        Window.Close()
+    End Sub
+
+End Class
