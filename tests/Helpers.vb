@@ -30,6 +30,7 @@ Friend Module Helpers
 
     ' The main window as the program's code reaches it, opened with no saved history.
     Function OpenWindow() As iXCopy.frmXcopy
+        iXCopy.My.MyProject.Forms.frmXcopy = Nothing
         SaveSetting(iXCopy.My.MyProject.Application.Info.Title, "Settings", "HistCnt", "0")
         Dim Window As iXCopy.frmXcopy = iXCopy.My.MyProject.Forms.frmXcopy
         Window.Show()
