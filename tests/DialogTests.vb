@@ -23,7 +23,8 @@ Public Class DialogTests
         Window.cmdLogfile.PerformClick()
         Assert.Equal(LogFile, Window.txtLogfile.Text)
         Window.Close()
-        Window = OpenWindow()
+        Window = iXCopy.My.MyProject.Forms.frmXcopy
+        Window.Show()
         While Window.tmrDelay.Enabled
             Pump()
         End While

@@ -28,10 +28,11 @@ Friend Module Helpers
         close(Opened)
     End Sub
 
-    ' The main window as the program's code reaches it, opened with no saved history.
+    ' The main window as the program's code reaches it, opened with no saved history or log file.
     Function OpenWindow() As iXCopy.frmXcopy
         iXCopy.My.MyProject.Forms.frmXcopy = Nothing
         SaveSetting(iXCopy.My.MyProject.Application.Info.Title, "Settings", "HistCnt", "0")
+        SaveSetting(iXCopy.My.MyProject.Application.Info.Title, "Settings", "LogFile", "")
         Dim Window As iXCopy.frmXcopy = iXCopy.My.MyProject.Forms.frmXcopy
         Window.Show()
         Pump()
