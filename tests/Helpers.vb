@@ -62,17 +62,19 @@ Friend Module Helpers
     End Sub
 
     ' Starts the program as its own process with these arguments and answers to its dialogs, and
-    ' waits for it to end; gives what its dialogs showed. Mono splits the arguments as a shell
+    ' waits for it to end with no exception; gives what its dialogs showed. Mono splits the arguments as a shell
     ' does, so backslashes are doubled.
     Function Launch(ByVal Args As String, ParamArray Lines() As String) As String
         Dim Info As New ProcessStartInfo("mono", """" & GetType(iXCopy.frmXcopy).Assembly.Location & """ " & Args.Replace("\", "\\")) With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardError = True}
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardError = True, .RedirectStandardOutput = True}
         Using Program As Process = Process.Start(Info)
             Program.StandardInput.Write(String.Join(vbLf, Lines) & vbLf)
             Program.StandardInput.Close()
+            Dim Output As Threading.Tasks.Task(Of String) = Program.StandardOutput.ReadToEndAsync()
             Dim Messages As String = Program.StandardError.ReadToEnd()
             Assert.True(Program.WaitForExit(60000))
             Assert.Equal(0, Program.ExitCode)
+            Assert.DoesNotContain("Exception", Output.Result & Messages)
             Return Messages
         End Using
     End Function
