@@ -10,7 +10,7 @@ Namespace Global.AxMSComCtl2
         Public Property OcxState As System.Windows.Forms.AxHost.State
         Public Property AutoPlay As Boolean
         ' The file last opened, Nothing once closed.
-        Public Property FileName As String
+        Private FileName As String
 
         Public Sub Open(ByVal bstrFilename As String)
             FileName = bstrFilename

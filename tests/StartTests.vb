@@ -2,7 +2,8 @@ Public Class StartTests
 
     <Fact>
     Sub StartShowsTheMainWindowWithTheNote()
-        Dim Shown As Boolean, NoteShown As Boolean, Note As String = Nothing
+        Dim Shown As Boolean, NoteShown As Boolean, Note As String = Nothing, AviWritten As Boolean
+        Dim AviFile As String = Path.Combine(Path.GetDirectoryName(GetType(iXCopy.frmXcopy).Assembly.Location), "FILECOPY.avi")
         Dim Check As New Timer With {.Interval = 500}
         AddHandler Check.Tick,
             Sub()
@@ -11,6 +12,7 @@ Public Class StartTests
                 Shown = Window.Visible
                 NoteShown = Window.txtNote.Visible
                 Note = Window.txtNote.Text
+                AviWritten = File.Exists(AviFile)
                 Window.Close()
             End Sub
         Check.Start()
@@ -18,6 +20,8 @@ Public Class StartTests
         Assert.True(Shown)
         Assert.True(NoteShown)
         Assert.Contains("Start XCopy", Note)
+        Assert.True(AviWritten)
+        Assert.False(File.Exists(AviFile))
     End Sub
 
 End Class
