@@ -53,35 +53,34 @@ Public Class CopyTests
         Return String.Join(" ", Names)
     End Function
 
-    <Fact>
-    Sub NewTakesFilesMissingOrOlderAtTheDestination()
+    ' Runs each set of switches in turn over one such pair and gives what each run has copied.
+    Private Shared Function CopiedBy(ParamArray Switches() As String) As String()
         Dim Dst As String = Nothing, Src As String = Pair(Dst)
         Dim Window As iXCopy.frmXcopy = OpenWindow()
-        Run(Window, "/N /S=" & Src & " /D=" & Dst)
-        Assert.Equal("a.txt c.txt", Copied(Dst))
+        Dim Results As New List(Of String)
+        For Each Switch As String In Switches
+            Run(Window, Switch & " /S=" & Src & " /D=" & Dst)
+            Results.Add(Copied(Dst))
+        Next
         Window.Close()
+        Return Results.ToArray()
+    End Function
+
+    <Fact>
+    Sub NewTakesFilesMissingOrOlderAtTheDestination()
+        Assert.Equal({"a.txt c.txt"}, CopiedBy("/N"))
     End Sub
 
     <Fact>
     Sub PreExistingTakesOnlyFilesAtTheDestination()
-        Dim Dst As String = Nothing, Src As String = Pair(Dst)
-        Dim Window As iXCopy.frmXcopy = OpenWindow()
-        Run(Window, "/P /S=" & Src & " /D=" & Dst)
-        Assert.Equal("a.txt b.txt", Copied(Dst))
-        Window.Close()
+        Assert.Equal({"a.txt b.txt"}, CopiedBy("/P"))
     End Sub
 
     ' Mono's files carry no archive attribute, so /M alone selects nothing: with /N it must hold
     ' too, while /O takes what /N takes.
     <Fact>
     Sub SeveralFiltersMustAllHoldUnlessOr()
-        Dim Dst As String = Nothing, Src As String = Pair(Dst)
-        Dim Window As iXCopy.frmXcopy = OpenWindow()
-        Run(Window, "/M /N /S=" & Src & " /D=" & Dst)
-        Assert.Equal("", Copied(Dst))
-        Run(Window, "/M /N /O /S=" & Src & " /D=" & Dst)
-        Assert.Equal("a.txt c.txt", Copied(Dst))
-        Window.Close()
+        Assert.Equal({"", "a.txt c.txt"}, CopiedBy("/M /N", "/M /N /O"))
     End Sub
 
     <Fact>

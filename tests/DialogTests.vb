@@ -108,14 +108,10 @@ Public Class DialogTests
         Assert.Contains("[ShellExecute] open " & LogFile, Shown())
         File.Delete(LogFile)
         Dim ErrorShown As String = Nothing
-        Dim Dismiss As New Timer With {.Interval = 300}
-        AddHandler Dismiss.Tick,
-            Sub()
-                For Each Box As Form In Application.OpenForms
-                    If Box IsNot Window Then ErrorShown = Box.Text : Box.Close() : Dismiss.Stop() : Exit For
-                Next
-            End Sub
-        Dismiss.Start()
+        WhenShown(Sub(Box)
+                      ErrorShown = Box.Text
+                      Box.Close()
+                  End Sub)
         Window.btnViewLog.PerformClick()
         Assert.Equal("Error", ErrorShown)
         Window.Close()

@@ -46,6 +46,18 @@ Friend Module Helpers
         Next
     End Sub
 
+    ' Runs Act on the first window the program opens over the main one, once it is up.
+    Sub WhenShown(ByVal Act As Action(Of Form))
+        Dim Check As New Timer With {.Interval = 300}
+        AddHandler Check.Tick,
+            Sub()
+                For Each Opened As Form In Application.OpenForms
+                    If Not TypeOf Opened Is iXCopy.frmXcopy Then Check.Stop() : Act(Opened) : Exit For
+                Next
+            End Sub
+        Check.Start()
+    End Sub
+
     ' Fills the window from a command line, as choosing it from the recent configurations does.
     Sub Choose(ByVal Window As iXCopy.frmXcopy, ByVal CmdLine As String)
         Window.cboRecent.Items.Add(CmdLine)

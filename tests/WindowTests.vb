@@ -1,17 +1,5 @@
 Public Class WindowTests
 
-    ' Runs Act on the first window the program opens over the main one, once it is up.
-    Private Shared Sub WhenShown(ByVal Act As Action(Of Form))
-        Dim Check As New Timer With {.Interval = 300}
-        AddHandler Check.Tick,
-            Sub()
-                For Each Shown As Form In Application.OpenForms
-                    If Not TypeOf Shown Is iXCopy.frmXcopy Then Check.Stop() : Act(Shown) : Exit For
-                Next
-            End Sub
-        Check.Start()
-    End Sub
-
     ' The strings of a Shell Link file: its target, then description, working folder, arguments
     ' and icon where they are set.
     Private Shared Function ReadLink(ByVal LinkFile As String) As String()
