@@ -414,10 +414,11 @@ Partial Friend Class frmXcopy
 
     Private Sub cmdLogFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogfile.Click
 
-        LogFile = SelectFile()
-        ' An empty result, such as a cancelled dialog, leaves the text box and the stored setting
-        ' unchanged.
-        If Len(LogFile) Then
+        Dim sFile As String = SelectFile()
+        ' An empty result, such as a cancelled dialog, leaves LogFile, the text box and the stored
+        ' setting unchanged.
+        If Len(sFile) Then
+            LogFile = sFile
             txtLogfile.Text = LogFile
             SaveSetting(My.Application.Info.Title, "Settings", "LogFile", LogFile)
         End If

@@ -545,6 +545,8 @@ Partial Friend Class frmXcopy
                     "Yes=Overwrite, No=Append, Cancel=Stop", MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, sName & " Already Exists") - 2
                     Select Case iRet
                         Case vbCancel - 2
+                            ' BatchPath is reset so the next click asks for a file again.
+                            BatchPath = Nothing
                             Exit Sub
                         ' Yes keeps only the new header, so the existing file is overwritten.
                         Case vbYes - 2

@@ -201,6 +201,9 @@ DoneTest:
                                 ' "C:\" has length 3 and becomes "C:" unchecked. "C:\Data\"
                                 ' becomes "C:\Data" checked.
                                 If Len(iFrom) <> 3 Then chkIncludeFolder.Checked = True
+                            Else
+                                ' A path with no drive or share, such as "\Data\", is never a root.
+                                chkIncludeFolder.Checked = True
                             End If
                             iFrom = VB.Left(iFrom, Len(iFrom) - 1)
                         End If

@@ -36,9 +36,8 @@ Module modNetPathFunctions
 
     ''' <summary>
     ''' Resolves a UNC path to a drive letter plus the rest of the path: "\\srv\data\a\b.txt" on X:
-    ''' gives "X:\a\b.txt". With no matching drive only "\\srv\data" is returned and the rest is
-    ''' dropped. A path with no backslash after the server returns Nothing, and a non-UNC path comes
-    ''' back trimmed.
+    ''' gives "X:\a\b.txt". With no matching drive the path comes back whole. A path with no
+    ''' backslash after the server returns Nothing, and a non-UNC path comes back trimmed.
     ''' </summary>
     Public Function GetDriveFromNetPath(ByVal NetPath As String) As String
         Dim UNCServerName As String
@@ -106,7 +105,7 @@ Module modNetPathFunctions
                 End If
             Next i
         End If
-        GetDriveFromNetPath = conn
+        GetDriveFromNetPath = conn & OtherData
     End Function
 
     ''' <summary>

@@ -89,7 +89,27 @@ Public Class CopyTests
         Dim Window As iXCopy.frmXcopy = OpenWindow()
         Run(Window, "/S=" & Src & " /D=" & Dst, Window.chkIncludeFolder)
         Assert.Equal(Path.GetFileName(Src.Replace("\", "/")) & "/ " & Path.GetFileName(Src.Replace("\", "/")) & "/a.txt", Listing(Dst))
+        ' Read back, a source with a trailing backslash and no drive letter ticks the box again.
+        Dim Again As String = Tree()
+        Run(Window, "/S=" & Src & "\ /D=" & Again)
+        Assert.Equal(Listing(Dst), Listing(Again))
         Window.Close()
+    End Sub
+
+    ' A \\server\share\folder path with no drive mapped to the share copies that folder alone. The
+    ' share is a folder two levels deep, such as \\tmp\share, and the destination is outside it.
+    <Fact>
+    Sub NetworkPathCopiesTheFolderNamed()
+        Dim Share As String = "\" & Path.GetTempPath().Split("/"c)(1) & "\" & Path.GetRandomFileName(), Dst As String = Tree()
+        Directory.Move(Tree("data/a.txt", "data/sub/b.txt", "other/o.txt"), Share)
+        Try
+            Dim Window As iXCopy.frmXcopy = OpenWindow()
+            Run(Window, "/I /S=\" & Share & "\data /D=" & Dst)
+            Assert.Equal("a.txt sub/ sub/b.txt", Listing(Dst))
+            Window.Close()
+        Finally
+            Directory.Delete(Share, True)
+        End Try
     End Sub
 
     <Fact>

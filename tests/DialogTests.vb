@@ -32,6 +32,22 @@ Public Class DialogTests
         Window.Close()
     End Sub
 
+    ' A cancelled dialog leaves the log that the box shows in use.
+    <Fact>
+    Sub CancelledLogDialogKeepsTheLog()
+        Dim Src As String = Tree("a.txt"), Dst As String = Tree(), LogFile As String = Tree() & "\copy.log"
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Answer(LogFile, "")
+        Window.cmdLogfile.PerformClick()
+        Window.cmdLogfile.PerformClick()
+        Window.txtFrom.Text = Src
+        Window.txtTo.Text = Dst
+        Window.cmdXcopy.PerformClick()
+        Assert.Contains("End XCPY", File.ReadAllText(LogFile))
+        Assert.True(Window.btnViewLog.Visible)
+        Window.Close()
+    End Sub
+
     <Fact>
     Sub BrowsingFillsFromAndTo()
         Dim Src As String = Tree(), Dst As String = Tree()
@@ -94,6 +110,23 @@ Public Class DialogTests
         Answer(Batch, "Yes")
         Window.cmdBatch.PerformClick()
         Assert.Equal("@Echo iXCopy Backup Batch file", File.ReadAllLines(Batch)(0))
+        Window.Close()
+    End Sub
+
+    ' Cancel at the overwrite question stops, and the next click asks for a file again.
+    <Fact>
+    Sub CancelledBatchFileIsLeftAsItWas()
+        Dim Src As String = Tree(), Dst As String = Tree(), Batch As String = Tree() & "\backup.bat"
+        Dim Old As String = "@Echo old" & vbCrLf & "Start old" & vbCrLf & "@Exit" & vbCrLf
+        File.WriteAllText(Batch, Old)
+        Dim Window As iXCopy.frmXcopy = OpenWindow()
+        Window.txtFrom.Text = Src
+        Window.txtTo.Text = Dst
+        Answer(Batch, "Cancel", "")
+        Window.cmdBatch.PerformClick()
+        Window.cmdBatch.PerformClick()
+        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(Shown(), "\[Open\] Create BATCH File").Count)
+        Assert.Equal(Old, File.ReadAllText(Batch))
         Window.Close()
     End Sub
 
