@@ -89,14 +89,21 @@ Public Class DialogTests
         Window.Close()
     End Sub
 
-    ' An existing batch file is appended to up to its @Exit line, or overwritten.
+    ' An existing batch file is left as it was on Cancel, when the next click asks for a file again,
+    ' and appended to up to its @Exit line, or overwritten.
     <Fact>
     Sub ExistingBatchFileIsAppendedOrOverwritten()
         Dim Src As String = Tree(), Dst As String = Tree(), Batch As String = Tree() & "\backup.bat"
-        File.WriteAllText(Batch, "@Echo old" & vbCrLf & "Start old" & vbCrLf & "@Exit" & vbCrLf & "after" & vbCrLf)
+        Dim Old As String = "@Echo old" & vbCrLf & "Start old" & vbCrLf & "@Exit" & vbCrLf & "after" & vbCrLf
+        File.WriteAllText(Batch, Old)
         Dim Window As iXCopy.frmXcopy = OpenWindow()
         Window.txtFrom.Text = Src
         Window.txtTo.Text = Dst
+        Answer(Batch, "Cancel", "")
+        Window.cmdBatch.PerformClick()
+        Window.cmdBatch.PerformClick()
+        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(Shown(), "\[Open\] Create BATCH File").Count)
+        Assert.Equal(Old, File.ReadAllText(Batch))
         Answer(Batch, "No")
         Window.cmdBatch.PerformClick()
         Assert.Contains("backup.bat Already Exists" & vbLf & "Batch File 'backup.bat' Already Exists. Overwrite?", Shown())
@@ -110,23 +117,6 @@ Public Class DialogTests
         Answer(Batch, "Yes")
         Window.cmdBatch.PerformClick()
         Assert.Equal("@Echo iXCopy Backup Batch file", File.ReadAllLines(Batch)(0))
-        Window.Close()
-    End Sub
-
-    ' Cancel at the overwrite question stops, and the next click asks for a file again.
-    <Fact>
-    Sub CancelledBatchFileIsLeftAsItWas()
-        Dim Src As String = Tree(), Dst As String = Tree(), Batch As String = Tree() & "\backup.bat"
-        Dim Old As String = "@Echo old" & vbCrLf & "Start old" & vbCrLf & "@Exit" & vbCrLf
-        File.WriteAllText(Batch, Old)
-        Dim Window As iXCopy.frmXcopy = OpenWindow()
-        Window.txtFrom.Text = Src
-        Window.txtTo.Text = Dst
-        Answer(Batch, "Cancel", "")
-        Window.cmdBatch.PerformClick()
-        Window.cmdBatch.PerformClick()
-        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(Shown(), "\[Open\] Create BATCH File").Count)
-        Assert.Equal(Old, File.ReadAllText(Batch))
         Window.Close()
     End Sub
 
