@@ -14,6 +14,11 @@ Module modCenterCommonDialogs
 	''' activation. Only one dialog can be pending at a time.
 	''' </summary>
 	Private hHook As Integer
+	''' <summary>
+	''' The hook procedures are kept here while a hook is set, so that they are not collected.
+	''' </summary>
+	Private CenterFormProc As SbClsProcSetWindowsHook = AddressOf WinProcCenterForm
+	Private CenterScreenProc As SbClsProcSetWindowsHook = AddressOf WinProcCenterScreen
 	
 	<System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet:=System.Runtime.InteropServices.CharSet.Auto)> _
 	Public Structure SelectedFile
@@ -183,7 +188,7 @@ Module modCenterCommonDialogs
 	Public Const CD_LBSELSUB As Short = 1
 	Public Const CD_LBSELADD As Short = 2
 	Public FontDialog As CHOOSEFONTS
-	<System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet:=System.Runtime.InteropServices.CharSet.Auto)> _
+	<System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet:=System.Runtime.InteropServices.CharSet.Ansi)> _
 	Public Structure CHOOSEFONTS
 		Dim lStructSize As Integer
 		Dim hwndOwner As Integer
@@ -217,7 +222,7 @@ Module modCenterCommonDialogs
 		Dim lfClipPrecision As Byte
 		Dim lfQuality As Byte
 		Dim lfPitchAndFamily As Byte
-		<VBFixedArray(32)> Dim lfFaceName() As Byte
+		<VBFixedArray(32), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=LF_FACESIZE)> Dim lfFaceName() As Byte
 		Public Sub Initialize()
 			ReDim lfFaceName(LF_FACESIZE)
 		End Sub
@@ -300,7 +305,8 @@ Module modCenterCommonDialogs
 		Dim lpOFN As OPENFILENAME
 		Dim pszFile As String
 	End Structure
-    Public Declare Auto Function ChooseFont Lib "comdlg32.dll" Alias "ChooseFontW" (ByRef pChoosefont As CHOOSEFONTS) As Integer
+    ' The ANSI dialog, as LOGFONT holds its face name one byte a character.
+    Public Declare Ansi Function ChooseFont Lib "comdlg32.dll" Alias "ChooseFontA" (ByRef pChoosefont As CHOOSEFONTS) As Integer
     Public Declare Auto Function PrintDlg Lib "comdlg32.dll" Alias "PrintDlgW" (ByRef pPrintdlg As PRINTDLGS) As Integer
 	
 	Public PrintDialog As PRINTDLGS
@@ -317,8 +323,8 @@ Module modCenterCommonDialogs
 	
 	Public Enum CDLGFlags
 		cdlgAllPages = &H0
-		cdlgCollate = &H8
-		cdlgDisablePrintToFile = &H8000
+		cdlgCollate = &H10
+		cdlgDisablePrintToFile = &H80000
 		cdlgHelpButton = &H800
 		cdlgHidePrintToFile = &H100000
 		cdlgNoPageNums = &H8
@@ -349,8 +355,8 @@ Module modCenterCommonDialogs
 		Dim j As Integer
         Dim prev As Integer
         Dim lReturn As Integer
-        ' Names go in at indices 1 to 200 and index 0 is never used. A selection of more than 200
-        ' names raises an index error.
+        ' Names go in from index 1 and index 0 is never used. The array grows by 200 names when it
+        ' is full.
         Dim sTempFiles(200) As String
 		Dim lWindowStyle As Integer
         Dim lThreadID As Integer
@@ -375,11 +381,14 @@ Module modCenterCommonDialogs
 		' The hook is thread-local and must be installed just before the dialog call. It catches
 		' the dialog's activation, moves the window once, and then removes itself.
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterForm, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterScreen, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
 		End If
 		lReturnsp = GetOpenFileName(FileDialog)
+		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
+		' The open flags are not left for ShowSave, which keeps a caller's flags.
+		FileDialog.flags = 0
 		' A zero result from the dialog means cancel or error. Both are reported as bCanceled with
 		' sFiles Nothing.
 		If lReturnsp Then
@@ -400,6 +409,7 @@ Module modCenterCommonDialogs
 						ShowOpen.sLastDirectory = Mid(FileDialog.sFile, prev + 1, j - prev - 1)
 					End If
 					i = i + 1
+					If i > UBound(sTempFiles) Then ReDim Preserve sTempFiles(i + 200)
 					' When the next single null is also the start of the double null, the text
 					' after j is the last name. Setting nFilesSelected ends the loop.
 					If InStr(j + 1, FileDialog.sFile, vbNullChar, CompareMethod.Text) = InStr(j + 1, FileDialog.sFile, vbNullChar & vbNullChar, CompareMethod.Text) Then
@@ -463,16 +473,19 @@ Module modCenterCommonDialogs
 		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterForm, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterScreen, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
 		End If
 		lReturnsp = GetSaveFileName(FileDialog)
+		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
 		' sFiles is sized before the result is known and set back to Nothing on cancel.
 		ReDim SaveResult.sFiles(1)
 		If lReturnsp Then
 			SaveResult.sLastDirectory = Left(FileDialog.sFile, FileDialog.nFileOffset)
 			SaveResult.nFilesSelected = 1
+			' The extra null makes sure InStr finds a terminator.
+			FileDialog.sFile = FileDialog.sFile & Chr(0)
 			SaveResult.sFiles(1) = Mid(FileDialog.sFile, FileDialog.nFileOffset + 1, InStr(1, FileDialog.sFile, Chr(0), CompareMethod.Text) - FileDialog.nFileOffset - 1)
 			SaveResult.bCanceled = False
 		Else
@@ -517,11 +530,12 @@ Module modCenterCommonDialogs
 		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterForm, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterScreen, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
 		End If
 		lReturnsp = ChooseColor(ColorDialog)
+		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
 		If lReturnsp Then
 			ShowColor.bCanceled = False
 			' rgbResult is a COLORREF, 0x00BBGGRR, which FromOle reads directly.
@@ -559,7 +573,9 @@ Module modCenterCommonDialogs
 		FontDialog.hDC = 0
 		FontDialog.lpfnHook = 0
 		FontDialog.lCustData = 0
-		FontDialog.lpLogFont = VarPtr(LogFnt)
+		' The dialog reads and writes the LOGFONT in memory of its own, copied back once it closes.
+		Dim LogFntPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Runtime.InteropServices.Marshal.SizeOf(GetType(LOGFONT)))
+		FontDialog.lpLogFont = LogFntPtr.ToInt32
 		' iPointSize is in tenths of a point, so 100 means 10 points. A nonzero size left from the
 		' previous call is kept.
 		If FontDialog.iPointSize = 0 Then
@@ -582,11 +598,15 @@ Module modCenterCommonDialogs
 		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterForm, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterScreen, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
 		End If
+		System.Runtime.InteropServices.Marshal.StructureToPtr(LogFnt, LogFntPtr, False)
 		lReturnsp = ChooseFont(FontDialog)
+		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
+		LogFnt = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(LogFntPtr, GetType(LOGFONT)), LOGFONT)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(LogFntPtr)
 		If lReturnsp <> 0 Then
 			ShowFont.bCanceled = False
 			' 400 is normal weight, so any heavier weight, such as 700, counts as bold.
@@ -624,13 +644,14 @@ Module modCenterCommonDialogs
 		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterForm, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProcCenterScreen, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
 		End If
 		PrintDialog.lStructSize = Len(PrintDialog)
 		PrintDialog.flags = flags
 		ShowPrinter = PrintDlg(PrintDialog)
+		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
 	End Function
 	
 	''' <summary>
@@ -656,6 +677,7 @@ Module modCenterCommonDialogs
 			Call SetWindowPos(wParam, 0, lScreenCenterX, lScreenCenterY, 0, 0, SWP_NOSIZE Or SWP_NOZORDER Or SWP_NOACTIVATE)
 			' The hook unhooks itself, so later activations of the same dialog are left alone.
 			Call UnhookWindowsHookEx(hHook)
+			hHook = 0
 		End If
 	End Function
 	
@@ -678,6 +700,7 @@ Module modCenterCommonDialogs
 			FormY = CInt(ParentRect.ITop + ((ParentRect.IBottom - ParentRect.ITop) / 2) - ((DialogRect.IBottom - DialogRect.ITop) / 2))
 			Call SetWindowPos(wParam, 0, FormX, FormY, 0, 0, SWP_NOSIZE Or SWP_NOZORDER Or SWP_NOACTIVATE)
 			Call UnhookWindowsHookEx(hHook)
+			hHook = 0
 		End If
 	End Function
 End Module

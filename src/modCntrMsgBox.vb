@@ -25,6 +25,9 @@ Module modCntrMsgBox
     ' Zero means no hook.
     Private hHook As Integer = 0
 
+    ' The hook procedure is kept here while the hook is set, so that it is not collected.
+    Private HookProc As ThreadProcCenterDelegate = AddressOf ThreadProcCenter
+
     ' The type for the ThreadProc delegate
     Public Delegate Function ThreadProcCenterDelegate(ByVal lMsg As Integer, _
                                                       ByVal wParam As Integer, _
@@ -145,7 +148,7 @@ Module modCntrMsgBox
         threadID = GetCurrentThreadId()
 
         ' Set the Hook
-        hHook = SetWindowsHookEx(WH_CBT, AddressOf ThreadProcCenter, _
+        hHook = SetWindowsHookEx(WH_CBT, HookProc, _
             hInstance, threadID)
 
         ' MessageBox is modal. The hook fires while the box is activated, before this call

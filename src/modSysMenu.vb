@@ -7,7 +7,7 @@ Module modSysMenu
     Private Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As IntPtr, ByVal lIndex As Integer) As Integer
     Private Declare Function SetWindowLong Lib "user32" Alias "SetWindowLongA" (ByVal hwnd As IntPtr, ByVal lIndex As Integer, ByVal dwNewLong As Integer) As Integer
     Private Declare Function RemoveMenu Lib "user32" (ByVal hMenu As IntPtr, ByVal nPosition As Integer, ByVal wFlags As Integer) As Integer
-    Private Declare Auto Function AppendMenu Lib "user32" Alias "AppendMenuA" (ByVal hMenu As IntPtr, ByVal wFlags As Integer, ByVal wIDNewItem As Integer, ByVal lpNewItem As String) As Integer
+    Private Declare Auto Function AppendMenu Lib "user32" Alias "AppendMenu" (ByVal hMenu As IntPtr, ByVal wFlags As Integer, ByVal wIDNewItem As Integer, ByVal lpNewItem As String) As Integer
     Private Declare Function DrawMenuBar Lib "user32" (ByVal hwnd As Integer) As Integer
 
     'Declare constants
@@ -155,7 +155,7 @@ Module modSysMenu
             'Redraw the title bar
             Call DrawMenuBar(TargetForm.Handle.ToInt32)
             'Set the function return value
-            VBAppendMenuItem = CurrentID
+            VBAppendMenuItem = 2000 + CurrentID - 1
         End If
 
     End Function
