@@ -103,7 +103,9 @@ Partial Friend Class frmXcopy
         For Inx = 1 To Len_Renamed
             If IsNumeric(VB.Mid(DateStamp, Inx, 1)) Then
                 Ary(Idx) = Ary(Idx) & VB.Mid(DateStamp, Inx, 1)
-            Else
+            ElseIf Idx < 2 And Len(Ary(Idx)) > 0 Then
+                ' A separator ends a group; one beside another separator, or after the third
+                ' group, adds none.
                 Idx = Idx + 1
             End If
         Next Inx
@@ -297,18 +299,21 @@ Partial Friend Class frmXcopy
         Try
             ' The animation is closed first because its file is deleted below.
             Animation1.Close()
-            With cboRecent
-                LastInx = .Items.Count
-                ' At most 25 recent entries are saved. Older "HistN" keys beyond HistCnt stay
-                ' stored but are never read back, because loading only reads up to HistCnt.
-                If LastInx > 25 Then LastInx = 25
+            ' A window closed while it loads, as for help, leaves the stored history as it is.
+            If FormLoaded Then
+                With cboRecent
+                    LastInx = .Items.Count
+                    ' At most 25 recent entries are saved. Older "HistN" keys beyond HistCnt stay
+                    ' stored but are never read back, because loading only reads up to HistCnt.
+                    If LastInx > 25 Then LastInx = 25
 
-                SaveSetting(My.Application.Info.Title, "Settings", "HistCnt", CStr(LastInx))
+                    SaveSetting(My.Application.Info.Title, "Settings", "HistCnt", CStr(LastInx))
 
-                For Idx = 0 To LastInx - 1
-                    SaveSetting(My.Application.Info.Title, "Settings", "Hist" & CStr(Idx), .Items.Item(Idx).ToString())
-                Next Idx
-            End With
+                    For Idx = 0 To LastInx - 1
+                        SaveSetting(My.Application.Info.Title, "Settings", "Hist" & CStr(Idx), .Items.Item(Idx).ToString())
+                    Next Idx
+                End With
+            End If
             IO.File.Delete(AviFile)
 
         Finally

@@ -116,6 +116,7 @@ Partial Friend Class frmXcopy
                     ' The leading "+" goes only into the xcopy call. GetCmdLine expresses the same
                     ' option as /C.
                     If chkCreateDest.Checked Then sTo = "+" & sTo
+                    RecentFiles.Clear()
                     cmdQuit.Select()
                     iCnt = xcopy(sFrom, sTo, chkSubdirs.Checked, chkModified.Checked, chkNewOnly.Checked, chkPreExisting.checked, chkNoHidden.Checked, chkNoSys.Checked, chkNoWin.Checked, chkNoPgm.Checked, chkCopyFldrs.Checked, chkNoEmptyFldrs.Checked, chkOR.Checked)
                     lblStatus.Text = Nothing
@@ -476,7 +477,7 @@ Partial Friend Class frmXcopy
         If chkCreateDest.Checked Then GetCmdLine = GetCmdLine & "/C "
         If chkExitApp.Checked Then GetCmdLine = GetCmdLine & "/X "
         GetCmdLine = GetCmdLine & "/S=" & sFrom & " /D=" & sTo
-        If Len(sLogFile) Then GetCmdLine = GetCmdLine & "/L=" & sLogFile
+        If Len(sLogFile) Then GetCmdLine = GetCmdLine & " /L=" & sLogFile
     End Function
 
     ''' <summary>
@@ -581,6 +582,11 @@ Partial Friend Class frmXcopy
                 ' Each run is added with Start, so every line opens in its own window.
                 Batch = Batch & "Start " & sCmd & vbCrLf
             Catch ex As Exception
+                ' A batch file that cannot be read is left as it is, and the next click asks again.
+                CntrMsgBox(Me, "Cannot read selected batch file:" & vbCrLf & BatchPath & vbCrLf & vbCrLf & _
+                "Error Description:" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Cannot Read Batch")
+                BatchPath = Nothing
+                Exit Sub
             End Try
             Dim Writer As StreamWriter
             Try

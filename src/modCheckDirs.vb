@@ -31,7 +31,7 @@ Module modCheckDirs
     '*-----------------------------------------------------------------------------*
     '| API Declarations                                                            |
     '*-----------------------------------------------------------------------------*
-    Private Declare Auto Function CreateFile Lib "kernel32" Alias "CreateFileA" _
+    Private Declare Auto Function CreateFile Lib "kernel32" Alias "CreateFile" _
         (ByVal lpFileName As String, _
          ByVal dwDesiredAccess As Integer, _
          ByVal dwShareMode As Integer, _
@@ -46,7 +46,7 @@ Module modCheckDirs
     Private Declare Function CloseHandle Lib "kernel32" _
         (ByVal hObject As Integer) As Integer
 
-    Private Declare Auto Function FindFirstFile Lib "kernel32" Alias "FindFirstFileA" _
+    Private Declare Auto Function FindFirstFile Lib "kernel32" Alias "FindFirstFile" _
         (ByVal lpFileName As String, _
          ByRef lpFindFileData As WIN32_FIND_DATA) As Integer
 
@@ -276,7 +276,7 @@ CheckIt:
         ' Each pass restarts from the full path, because the previous pass added one more existing
         ' level.
         intErrorCode = 0               'Reset our error count
-        strTmp = Src                   'Get the destination path data
+        strTmp = RemoveSlash(Src)      'Get the destination path data, a trailing "\" aside
 
         'Start stripping out directories looking for a match
         Do While True

@@ -14,13 +14,13 @@ Module modGetFileAndDirData
     Public Function GetFilePath(ByVal Path As String) As String
         ' Drops the last name part and its separator. Example: "C:\a\b.txt" gives "C:\a", and
         ' "C:\a" gives "C:".
-        Return Left$(Path, Len(Path) - Len(GetFileName(Path)) - 1)
+        Return Left$(Path, Math.Max(Len(Path) - Len(GetFileName(Path)) - 1, 0))
     End Function
 
     Public Function GetDirPath(ByVal Path As String) As String
         'If we are passed just a drive, don't strip it off
         If LCase$(GetDriveName(Path)) = LCase$(Path) Then Return Path
-        Return Left$(Path, Len(Path) - Len(GetDirName(Path)) - 1)
+        Return Left$(Path, Len(Path) - Len(GetFileName(Path)) - 1)
     End Function
 
     Public Function GetDriveName(ByVal Path As String) As String

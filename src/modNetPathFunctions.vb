@@ -121,7 +121,7 @@ Module modNetPathFunctions
             ' "A" gives 0, so A:, B: and anything past Z start from C: instead.
             i = Asc(UCase(StartFrom)) - 65
             If i < 2 Or i > 25 Then i = 2
-            For j = i To 26
+            For j = i To 25
                 fDrv = Chr(j + 65) & ":"
                 If GetDriveType(fDrv) < 2 Then
                     GetFreeDriveLetter = fDrv
@@ -242,7 +242,7 @@ Module modNetPathFunctions
         If Left(LocalDrive, 2) = "\\" Then
             tmp = GetDriveFromNetPath(LocalDrive)
             'If no drive for the network path, then assume it's not connected.
-            If Len(tmp) = 0 Then
+            If Len(tmp) = 0 OrElse Left(tmp, 2) = "\\" Then
                 GetDriveLetterType = 3
                 Exit Function
             End If

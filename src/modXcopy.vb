@@ -301,7 +301,8 @@ Module modXcopy
             ' and copies contents only.
             ssp = RemoveSlash(ssp)
         End If
-        If Not File.Exists(ssp) And Not Directory.Exists(ssp) Then
+        ' A file pattern after the last slash, such as "C:\data\*.txt", is checked by its folder.
+        If Not File.Exists(ssp) And Not Directory.Exists(If(s2 Or s3, Left(ssp, s1), ssp)) Then
             '6: Check for valid path name
             ExitXcopy()
             CntrMsgBox(frmXcopy, "Source spec for " & SrcPath & " cannot be found", _
@@ -353,7 +354,7 @@ Module modXcopy
             ' Success is judged by Directory.Exists below, not by an exception.
             Try
                 MkDir(dsp)
-            Finally
+            Catch
             End Try
             'Validate that directory was created
             If Directory.Exists(dsp) Then
@@ -490,16 +491,15 @@ Module modXcopy
             ' file.
             If Not LogData.Count = Nothing Then
                 Try
-                    Dim mfile As System.IO.StreamWriter
-                    mfile = My.Computer.FileSystem.OpenTextFileWriter(LogFile, AppendLog)
-                    Dim LogArray As Queue(Of System.String)
-                    ' LogArray refers to the same queue, so dequeuing here empties LogData itself.
-                    LogArray = LogData
-                    While LogArray.Count <> Nothing
-                        mfile.WriteLine(LogArray.Dequeue())
-                    End While
-                    LogArray = Nothing
-                    mfile.Close()
+                    Using mfile As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(LogFile, AppendLog)
+                        Dim LogArray As Queue(Of System.String)
+                        ' LogArray refers to the same queue, so dequeuing here empties LogData itself.
+                        LogArray = LogData
+                        While LogArray.Count <> Nothing
+                            mfile.WriteLine(LogArray.Dequeue())
+                        End While
+                        LogArray = Nothing
+                    End Using
                 Catch
                     LogDataAdd("  --Error. Could not create log file: " & LogFile)
                     CntrMsgBox(frmXcopy, "Could not create log file: " & LogFile, MsgBoxStyle.Exclamation, "Log File Error")
@@ -519,6 +519,7 @@ Module modXcopy
         frmXcopy.ToolTip1.SetToolTip(frmXcopy.lblMBytesV, "Total data size copied")
 
         '9: Exit function
+        ExitXcopy()
         Return frmXcopy.ErrCnt 'Exit process
     End Function
 #End Region

@@ -24,12 +24,16 @@ Public Class CopyTests
         Window.Close()
     End Sub
 
+    ' A source may end in a file pattern, which takes the matching files of that folder.
     <Fact>
     Sub CommandLineCopiesAndExits()
-        Dim Src As String = Tree("a.txt", "sub/b.txt"), Dst As String = Tree() & "\new", LogFile As String = Tree() & "\copy.log"
+        Dim Src As String = Tree("a.txt", "sub/b.txt", "c.dat"), Dst As String = Tree() & "\new", LogFile As String = Tree() & "\copy.log"
         Launch("/I /C /S=" & Src & " /D=" & Dst & " /L=" & LogFile & " /X")
-        Assert.Equal("a.txt sub/ sub/b.txt", Listing(Dst))
+        Assert.Equal("a.txt c.dat sub/ sub/b.txt", Listing(Dst))
         Assert.Contains("End XCPY", File.ReadAllText(LogFile))
+        Dst = Tree()
+        Launch("/S=" & Src & "\*.txt /D=" & Dst & " /X")
+        Assert.Equal("a.txt", Listing(Dst))
     End Sub
 
     ' A source a.txt older at the destination, b.txt as old as there, and c.txt not there yet.
@@ -192,6 +196,9 @@ Public Class CopyTests
         Answer()
         Assert.Equal(0, iXCopy.modXcopy.Xcopy(Src, Dst & "\file\"))
         Assert.Contains("Destination path is not a directory", Shown())
+        Answer()
+        Assert.Equal(0, iXCopy.modXcopy.Xcopy(Src, Dst & "\file\sub\"))
+        Assert.Contains("Cannot create destination path", Shown())
         iXCopy.My.MyProject.Forms.frmXcopy.Close()
     End Sub
 

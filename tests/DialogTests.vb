@@ -1,9 +1,14 @@
 Public Class DialogTests
 
+    ' Help closes the window as it loads, and leaves the stored recent configurations.
     <Fact>
     Sub HelpShowsTheSwitchesAndCloses()
+        Dim Title As String = GetType(iXCopy.frmXcopy).Assembly.GetName().Name
+        SaveSetting(Title, "Settings", "Hist0", "/S=\a /D=\b")
+        SaveSetting(Title, "Settings", "HistCnt", "1")
         Assert.Contains("Command Line Options:", Launch("/H"))
         Assert.Contains("/H[elp]", Launch("notaswitch"))
+        Assert.Equal("1", GetSetting(Title, "Settings", "HistCnt"))
         Dim Window As iXCopy.frmXcopy = OpenWindow()
         Answer()
         Window.cmdHelp.PerformClick()
@@ -89,8 +94,8 @@ Public Class DialogTests
         Window.Close()
     End Sub
 
-    ' An existing batch file is left as it was on Cancel, when the next click asks for a file again,
-    ' and appended to up to its @Exit line, or overwritten.
+    ' An existing batch file is left as it was on Cancel or when it cannot be read, when the next
+    ' click asks for a file again, and appended to up to its @Exit line, or overwritten.
     <Fact>
     Sub ExistingBatchFileIsAppendedOrOverwritten()
         Dim Src As String = Tree(), Dst As String = Tree(), Batch As String = Tree() & "\backup.bat"
@@ -103,6 +108,13 @@ Public Class DialogTests
         Window.cmdBatch.PerformClick()
         Window.cmdBatch.PerformClick()
         Assert.Equal(2, Text.RegularExpressions.Regex.Matches(Shown(), "\[Open\] Create BATCH File").Count)
+        Assert.Equal(Old, File.ReadAllText(Batch))
+        ' Held open with no one else to read it, it cannot be appended to and is left as it was.
+        Using Held As New FileStream(Batch, FileMode.Open, FileAccess.Read, FileShare.Write)
+            Answer(Batch, "No", "")
+            Window.cmdBatch.PerformClick()
+        End Using
+        Assert.Contains("Cannot read selected batch file", Shown())
         Assert.Equal(Old, File.ReadAllText(Batch))
         Answer(Batch, "No")
         Window.cmdBatch.PerformClick()
@@ -144,7 +156,7 @@ Public Class DialogTests
     <Fact>
     Sub CommandLineFormatRoundTrips()
         Dim Src As String = Tree("a b/"), LogFile As String = Tree() & "\my log.txt"
-        Dim Args As String = "/M /N /O /R /I /E /Y /W /G /F /T /C /X /S=""" & Src & "\a b"" /D=" & Src & "\out/L=""+" & LogFile & """"
+        Dim Args As String = "/M /N /O /R /I /E /Y /W /G /F /T /C /X /S=""" & Src & "\a b"" /D=" & Src & "\out /L=""+" & LogFile & """"
         File.WriteAllText(LogFile, "")
         Dim Window As iXCopy.frmXcopy = OpenWindow()
         Choose(Window, Args)

@@ -1,5 +1,6 @@
 Public Class StartTests
 
+    ' It starts under a culture whose short date has more separators too, as "2026. 12. 15.".
     <Fact>
     Sub StartShowsTheMainWindowWithTheNote()
         Dim Shown As Boolean, NoteShown As Boolean, Note As String = Nothing, AviWritten As Boolean
@@ -16,7 +17,13 @@ Public Class StartTests
                 Window.Close()
             End Sub
         Check.Start()
-        GetType(iXCopy.frmXcopy).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("hu-HU")
+        Try
+            GetType(iXCopy.frmXcopy).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
         Assert.True(Shown)
         Assert.True(NoteShown)
         Assert.Contains("Start XCopy", Note)

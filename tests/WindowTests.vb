@@ -62,6 +62,11 @@ Public Class WindowTests
         Window.btnViewList.PerformClick()
         Assert.Equal("Files Copied (2)", Caption)
         Assert.Equal("000001  " & Src & "\/a.txt" & vbCrLf & "000002  " & Src & "\/b.txt", List)
+        ' A run whose destination cannot be created lists nothing.
+        WhenShown(Sub(Box) Box.Close())
+        Answer()
+        Run(Window, "/C /S=" & Src & " /D=" & Tree("file") & "\file\sub")
+        Assert.False(Window.btnViewList.Visible)
         Window.Close()
     End Sub
 
