@@ -1,7 +1,6 @@
 Imports System.Runtime.InteropServices ' allows declarations to access APIs
 Imports IWshRuntimeLibrary
-Imports microsoft.VisualBasic.FileIO.FileSystem
-Imports microsoft.VisualBasic.Compatibility
+Imports Microsoft.VisualBasic.FileIO.FileSystem
 Imports System.IO
 
 Partial Friend Class frmXcopy
@@ -418,7 +417,7 @@ Partial Friend Class frmXcopy
 
         With FileDialog
             .sFilter = "Text Files (*.txt)" & vbNullChar & "*.txt" & vbNullChar & "All Files (*.*)" & vbNullChar & "*.*"
-            .flags = &H200000 Or &H80000 Or &H200 Or &H4
+            .flags = OFN_LONGNAMES Or OFN_EXPLORER Or OFN_ALLOWMULTISELECT Or OFN_HIDEREADONLY
             .sDlgTitle = "Select Log File"
             .sInitDir = My.Application.Info.DirectoryPath & "\"
         End With
@@ -515,11 +514,11 @@ Partial Friend Class frmXcopy
     Private Sub cmdBatch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBatch.Click
         ' BatchPath Nothing means no batch file has been chosen yet. Once it is set, later clicks
         ' skip the dialog and add another Start line to the in-memory Batch.
-        If ((BatchPath) Is Nothing) Then
+        If BatchPath Is Nothing Then
             Try
                 With FileDialog
                     .sFilter = "Batch files (*.bat)|*.bat"
-                    .flags = &H200000 Or &H80000 Or &H4 Or &H2
+                    .flags = OFN_LONGNAMES Or OFN_EXPLORER Or OFN_HIDEREADONLY Or OFN_OVERWRITEPROMPT
 
                     .sDlgTitle = "Create BATCH File"
                     .sDefFileExt = "bat"
@@ -539,20 +538,17 @@ Partial Friend Class frmXcopy
                     iPos = InStrRev(BatchPath, "\")
                     sName = Mid(BatchPath, iPos + 1)
                     Dim iRet As Integer
-                    ' Question (32) + OkCancel (1) + AbortRetryIgnore (2) = 35, which is Question
-                    ' with Yes/No/Cancel buttons. Subtracting 2 from the result is matched by
-                    ' subtracting 2 in every Case.
                     iRet = CntrMsgBox(Me, "Batch File '" & sName & "' Already Exists. Overwrite?" & vbCrLf & _
-                    "Yes=Overwrite, No=Append, Cancel=Stop", MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, sName & " Already Exists") - 2
+                    "Yes=Overwrite, No=Append, Cancel=Stop", MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, sName & " Already Exists")
                     Select Case iRet
-                        Case vbCancel - 2
+                        Case vbCancel
                             ' BatchPath is reset so the next click asks for a file again.
                             BatchPath = Nothing
                             Exit Sub
                         ' Yes keeps only the new header, so the existing file is overwritten.
-                        Case vbYes - 2
+                        Case vbYes
 
-                        Case vbNo - 2
+                        Case vbNo
                             Dim Reader As System.IO.StreamReader
                             Reader = My.Computer.FileSystem.OpenTextFileReader(BatchPath)
 
@@ -575,10 +571,10 @@ Partial Friend Class frmXcopy
                             End While
                     End Select
                 End If
-                Dim KillFrom As String, sCmd As String
-                KillFrom = GetCmdData()
+                Dim sPath As String, sCmd As String
+                sPath = GetCmdData()
                 sCmd = GetCmdLine()
-                AddItemToHistory(Mid(sCmd, Len(KillFrom) + 2))
+                AddItemToHistory(Mid(sCmd, Len(sPath) + 2))
                 ' Each run is added with Start, so every line opens in its own window.
                 Batch = Batch & "Start " & sCmd & vbCrLf
             Catch ex As Exception
@@ -612,9 +608,9 @@ Partial Friend Class frmXcopy
         End If
         ' Later clicks rebuild the whole file from Batch plus the new line.
         Batch = Batch & "Start " & GetCmdLine() & vbCrLf
-        Dim HistoryWriter As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(BatchPath, False)
-        HistoryWriter.Write(Batch & "@Exit" & vbCrLf)
-        HistoryWriter.Close()
+        Dim BatchWriter As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(BatchPath, False)
+        BatchWriter.Write(Batch & "@Exit" & vbCrLf)
+        BatchWriter.Close()
         CntrMsgBox(Me, "Added sequence to " & BatchPath & vbCrLf & vbCrLf & "File So Far:" & vbCrLf & Batch, MsgBoxStyle.Information, "Operation Successful")
     End Sub
 

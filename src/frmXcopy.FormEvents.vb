@@ -63,7 +63,7 @@ Partial Friend Class frmXcopy
         Dim Hist As Integer
         Dim Idx As Integer
         Dim Inx As Integer
-        Dim Len_Renamed As Integer
+        Dim DateLen As Integer
         Dim NoDriveFrom As Boolean
 
         picFrame.BorderStyle = BorderStyle.None
@@ -97,10 +97,10 @@ Partial Friend Class frmXcopy
         'get date stamp - yyyymmdd
         DateStamp = Now.ToString("d")
 
-        Len_Renamed = VB.Len(DateStamp)
+        DateLen = VB.Len(DateStamp)
         Idx = 0
         ReDim Ary(2)
-        For Inx = 1 To Len_Renamed
+        For Inx = 1 To DateLen
             If IsNumeric(VB.Mid(DateStamp, Inx, 1)) Then
                 Ary(Idx) = Ary(Idx) & VB.Mid(DateStamp, Inx, 1)
             ElseIf Idx < 2 And Len(Ary(Idx)) > 0 Then

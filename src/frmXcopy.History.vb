@@ -36,7 +36,7 @@ Partial Friend Class frmXcopy
                 Else
                     ' LParam points at a MINMAXINFO owned by Windows. It is read, changed, written
                     ' back in place, and a zero result marks the message as handled.
-                    minmax = CType(Marshal.PtrToStructure(CType(m.LParam, System.IntPtr), minmax.GetType), MINMAXINFO)
+                    minmax = CType(Marshal.PtrToStructure(m.LParam, minmax.GetType), MINMAXINFO)
                     minmax.ptMinTrackSize.X = FormStartWd
                     minmax.ptMinTrackSize.Y = FormStartHt
                     minmax.ptMaxTrackSize.X = My.Computer.Screen.WorkingArea.Width

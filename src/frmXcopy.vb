@@ -84,7 +84,7 @@ Partial Friend Class frmXcopy
     Friend WithEvents chkExitApp As System.Windows.Forms.CheckBox
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
 
-#Region "Form Varibles"
+#Region "Form Variables"
 
     Private AviFile As String
     Private CmdLineMode As Boolean
