@@ -17,8 +17,8 @@ Module modCenterCommonDialogs
 	''' <summary>
 	''' The hook procedures are kept here while a hook is set, so that they are not collected.
 	''' </summary>
-	Private CenterFormProc As SbClsProcSetWindowsHook = AddressOf WinProcCenterForm
-	Private CenterScreenProc As SbClsProcSetWindowsHook = AddressOf WinProcCenterScreen
+	Private CenterFormProc As WindowsHookProc = AddressOf WinProcCenterForm
+	Private CenterScreenProc As WindowsHookProc = AddressOf WinProcCenterScreen
 	
 	<System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet:=System.Runtime.InteropServices.CharSet.Auto)> _
 	Public Structure SelectedFile
@@ -222,7 +222,7 @@ Module modCenterCommonDialogs
 		Dim lfClipPrecision As Byte
 		Dim lfQuality As Byte
 		Dim lfPitchAndFamily As Byte
-		<VBFixedArray(32), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=LF_FACESIZE)> Dim lfFaceName() As Byte
+		<VBFixedArray(LF_FACESIZE), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=LF_FACESIZE)> Dim lfFaceName() As Byte
 		Public Sub Initialize()
 			ReDim lfFaceName(LF_FACESIZE)
 		End Sub
@@ -275,11 +275,11 @@ Module modCenterCommonDialogs
 	End Structure
     Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Integer) As Integer
 	
-	Public Delegate Function SbClsProcSetWindowsHook(ByVal lMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+	Public Delegate Function WindowsHookProc(ByVal lMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 	
 	Declare Function GetWindowLong Lib "user32"  Alias "GetWindowLongA"(ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
 	Declare Function GetCurrentThreadId Lib "kernel32" () As Integer
-    Declare Function SetWindowsHookEx Lib "user32"  Alias "SetWindowsHookExA"(ByVal idHook As Integer, ByVal lpfn As SbClsProcSetWindowsHook, ByVal hmod As Integer, ByVal dwThreadId As Integer) As Integer
+    Declare Function SetWindowsHookEx Lib "user32"  Alias "SetWindowsHookExA"(ByVal idHook As Integer, ByVal lpfn As WindowsHookProc, ByVal hmod As Integer, ByVal dwThreadId As Integer) As Integer
 	
 	Declare Function SetWindowPos Lib "user32"  (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
     Declare Function GetWindowRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
@@ -342,7 +342,7 @@ Module modCenterCommonDialogs
 	
 	Public Function VarPtr(ByVal o As Object) As Integer
 		Dim h As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(o, System.Runtime.InteropServices.GCHandleType.Pinned)
-		VarPtr = CType(h.AddrOfPinnedObject.ToInt32, Integer)
+		VarPtr = h.AddrOfPinnedObject.ToInt32
 		h.Free()
 	End Function
 	''' <summary>
@@ -354,21 +354,21 @@ Module modCenterCommonDialogs
 		Dim i As Integer
 		Dim j As Integer
         Dim prev As Integer
-        Dim lReturn As Integer
+        Dim lOwnerWnd As Integer
         ' Names go in from index 1 and index 0 is never used. The array grows by 200 names when it
         ' is full.
         Dim sTempFiles(200) As String
-		Dim lWindowStyle As Integer
+		Dim lInstance As Integer
         Dim lThreadID As Integer
-        Dim lReturnsp As Integer
+        Dim lResult As Integer
 		
 		ShowOpen = New SelectedFile
 		
-		lReturn = Frm.Handle.ToInt32
-		ParenthWnd = lReturn
+		lOwnerWnd = Frm.Handle.ToInt32
+		ParenthWnd = lOwnerWnd
 		' The dialog rejects the structure unless its size field is set.
 		FileDialog.nStructSize = Len(FileDialog)
-		FileDialog.hwndOwner = lReturn
+		FileDialog.hwndOwner = lOwnerWnd
 		FileDialog.sFileTitle = Space(2048)
 		FileDialog.nTitleSize = Len(FileDialog.sFileTitle)
 		FileDialog.sFile = FileDialog.sFile & Space(2047) & vbNullChar
@@ -376,22 +376,22 @@ Module modCenterCommonDialogs
 		FileDialog.flags = OFS_FILE_OPEN_FLAGS
 		' The value read here is the owner window's instance handle, which is passed as the hook
 		' module.
-		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
+		lInstance = GetWindowLong(lOwnerWnd, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		' The hook is thread-local and must be installed just before the dialog call. It catches
 		' the dialog's activation, moves the window once, and then removes itself.
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lInstance, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lInstance, lThreadID)
 		End If
-		lReturnsp = GetOpenFileName(FileDialog)
+		lResult = GetOpenFileName(FileDialog)
 		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
 		' The open flags are not left for ShowSave, which keeps a caller's flags.
 		FileDialog.flags = 0
 		' A zero result from the dialog means cancel or error. Both are reported as bCanceled with
 		' sFiles Nothing.
-		If lReturnsp Then
+		If lResult Then
 			' An empty title is taken to mean a multi-selection. The buffer then holds the
 			' directory, a null, each name followed by a null, and a second null at the end.
 			If Trim(FileDialog.sFileTitle) = "" Then
@@ -449,18 +449,18 @@ Module modCenterCommonDialogs
 	''' </summary>
 	Public Function ShowSave(ByRef Frm As System.Windows.Forms.Form, Optional ByVal centerForm As Boolean = True) As SelectedFile
 		
-		Dim lReturn As Integer
-		Dim lReturnsp As Integer
-		Dim lWindowStyle As Integer
+		Dim lOwnerWnd As Integer
+		Dim lResult As Integer
+		Dim lInstance As Integer
 		Dim lThreadID As Integer
 		Dim SaveResult As SelectedFile
 		
 		SaveResult = New SelectedFile
 		
-		lReturn = Frm.Handle.ToInt32
-		ParenthWnd = lReturn
+		lOwnerWnd = Frm.Handle.ToInt32
+		ParenthWnd = lOwnerWnd
 		FileDialog.nStructSize = Len(FileDialog)
-		FileDialog.hwndOwner = lReturn
+		FileDialog.hwndOwner = lOwnerWnd
 		FileDialog.sFileTitle = Space(2048)
 		FileDialog.nTitleSize = Len(FileDialog.sFileTitle)
 		' The buffer is reset on every call, so no earlier name is offered as the default.
@@ -470,18 +470,18 @@ Module modCenterCommonDialogs
 		If FileDialog.flags = 0 Then
 			FileDialog.flags = OFS_FILE_SAVE_FLAGS
 		End If
-		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
+		lInstance = GetWindowLong(lOwnerWnd, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lInstance, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lInstance, lThreadID)
 		End If
-		lReturnsp = GetSaveFileName(FileDialog)
+		lResult = GetSaveFileName(FileDialog)
 		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
 		' sFiles is sized before the result is known and set back to Nothing on cancel.
 		ReDim SaveResult.sFiles(1)
-		If lReturnsp Then
+		If lResult Then
 			SaveResult.sLastDirectory = Left(FileDialog.sFile, FileDialog.nFileOffset)
 			SaveResult.nFilesSelected = 1
 			' The extra null makes sure InStr finds a terminator.
@@ -503,17 +503,17 @@ Module modCenterCommonDialogs
 	''' </summary>
 	Public Function ShowColor(ByRef Frm As System.Windows.Forms.Form, Optional ByVal centerForm As Boolean = True) As SelectedColor
 		
-		Dim lReturn As Integer
-        Dim lReturnsp As Integer
+		Dim lOwnerWnd As Integer
+        Dim lResult As Integer
         Dim i As Integer
         Dim lThreadID As Integer
-        Dim lWindowStyle As Integer
+        Dim lInstance As Integer
 		Dim bytCustColors() As Byte
 		
 		ShowColor = New SelectedColor
 		
-		lReturn = Frm.Handle.ToInt32
-		ParenthWnd = lReturn
+		lOwnerWnd = Frm.Handle.ToInt32
+		ParenthWnd = lOwnerWnd
 		' An unset string equals "" here, so the custom colour buffer is built only on the first
 		' call. Its 64 bytes are the 16 four-byte custom colour slots.
 		If ColorDialog.lpCustColors = "" Then
@@ -523,20 +523,20 @@ Module modCenterCommonDialogs
 			Next i
 			ColorDialog.lpCustColors = StrConv(System.Text.Encoding.Unicode.GetString(bytCustColors), VbStrConv.Wide)
 		End If
-		ColorDialog.hwndOwner = lReturn
+		ColorDialog.hwndOwner = lOwnerWnd
 		ColorDialog.lStructSize = Len(ColorDialog)
 		' CC_RGBINIT makes the rgbResult left from the previous call the initial colour.
 		ColorDialog.flags = COLOR_FLAGS
-		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
+		lInstance = GetWindowLong(lOwnerWnd, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lInstance, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lInstance, lThreadID)
 		End If
-		lReturnsp = ChooseColor(ColorDialog)
+		lResult = ChooseColor(ColorDialog)
 		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
-		If lReturnsp Then
+		If lResult Then
 			ShowColor.bCanceled = False
 			' rgbResult is a COLORREF, 0x00BBGGRR, which FromOle reads directly.
 			ShowColor.oSelectedColor = System.Drawing.ColorTranslator.FromOle(ColorDialog.rgbResult)
@@ -552,24 +552,23 @@ Module modCenterCommonDialogs
 	''' colour.
 	''' </summary>
 	Public Function ShowFont(ByRef Frm As System.Windows.Forms.Form, ByVal startingFontName As String, Optional ByVal centerForm As Boolean = True) As SelectedFont
-		Dim lReturn As Integer
+		Dim lOwnerWnd As Integer
 		Dim LogFnt As LOGFONT
 		Dim i As Integer
         Dim lThreadID As Integer
-        Dim lReturnsp As Integer
-        Dim lWindowStyle As Integer
+        Dim lResult As Integer
+        Dim lInstance As Integer
 		
 		ShowFont = New SelectedFont
 		
 		LogFnt = New LOGFONT
 		LogFnt.Initialize()
-		ReDim LogFnt.lfFaceName(32)
-		lReturn = Frm.Handle.ToInt32
-		ParenthWnd = lReturn
+		lOwnerWnd = Frm.Handle.ToInt32
+		ParenthWnd = lOwnerWnd
 		FontDialog.nSizeMax = 0
 		FontDialog.nSizeMin = 0
 		FontDialog.nFontType = 0
-		FontDialog.hwndOwner = lReturn
+		FontDialog.hwndOwner = lOwnerWnd
 		FontDialog.hDC = 0
 		FontDialog.lpfnHook = 0
 		FontDialog.lCustData = 0
@@ -595,22 +594,22 @@ Module modCenterCommonDialogs
 		For i = 0 To (Len(startingFontName) - 1)
 			LogFnt.lfFaceName(i) = Asc(Mid(startingFontName, i + 1, 1))
 		Next 
-		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
+		lInstance = GetWindowLong(lOwnerWnd, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lInstance, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lInstance, lThreadID)
 		End If
 		System.Runtime.InteropServices.Marshal.StructureToPtr(LogFnt, LogFntPtr, False)
-		lReturnsp = ChooseFont(FontDialog)
+		lResult = ChooseFont(FontDialog)
 		If hHook Then UnhookWindowsHookEx(hHook) : hHook = 0
 		LogFnt = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(LogFntPtr, GetType(LOGFONT)), LOGFONT)
 		System.Runtime.InteropServices.Marshal.FreeHGlobal(LogFntPtr)
-		If lReturnsp <> 0 Then
+		If lResult <> 0 Then
 			ShowFont.bCanceled = False
 			' 400 is normal weight, so any heavier weight, such as 700, counts as bold.
-			ShowFont.bBold = CBool(IIf(LogFnt.lfWeight > 400, 1, 0))
+			ShowFont.bBold = LogFnt.lfWeight > 400
 			ShowFont.bItalic = (LogFnt.lfItalic <> 0)
 			ShowFont.bStrikeOut = (LogFnt.lfStrikeOut <> 0)
 			ShowFont.bUnderline = (LogFnt.lfUnderline <> 0)
@@ -632,21 +631,21 @@ Module modCenterCommonDialogs
 	''' means the user confirmed. PrintDialog persists across calls.
 	''' </summary>
 	Public Function ShowPrinter(ByRef Frm As System.Windows.Forms.Form, ByRef flags As CDLGFlags, Optional ByVal centerForm As Boolean = True) As Integer
-		Dim lReturn As Integer
+		Dim lOwnerWnd As Integer
 		Dim lThreadID As Integer
-		Dim lWindowStyle As Integer
+		Dim lInstance As Integer
 		
 		
-		lReturn = Frm.Handle.ToInt32
-		ParenthWnd = lReturn
-		PrintDialog.hwndOwner = lReturn
+		lOwnerWnd = Frm.Handle.ToInt32
+		ParenthWnd = lOwnerWnd
+		PrintDialog.hwndOwner = lOwnerWnd
 		PrintDialog.lStructSize = Len(PrintDialog)
-		lWindowStyle = GetWindowLong(lReturn, GWL_HINSTANCE)
+		lInstance = GetWindowLong(lOwnerWnd, GWL_HINSTANCE)
 		lThreadID = GetCurrentThreadId
 		If centerForm Then
-			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterFormProc, lInstance, lThreadID)
 		Else
-			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lWindowStyle, lThreadID)
+			hHook = SetWindowsHookEx(WH_CBT, CenterScreenProc, lInstance, lThreadID)
 		End If
 		PrintDialog.lStructSize = Len(PrintDialog)
 		PrintDialog.flags = flags

@@ -60,21 +60,21 @@ Module modSysMenu
 
     Public Sub VBRemoveMenuItem(ByVal TargetForm As Form, ByVal MenuToRemove As RemoveMenuEnum)
 
-        Dim lHwnd As IntPtr
-        Dim lReturnValue As Integer
+        Dim hMenu As IntPtr
+        Dim lNewStyle As Integer
         Dim lWindowStyle As Integer
 
-        'Store the system menu in lHwnd
-        lHwnd = GetSystemMenu(TargetForm.Handle, False)
+        'Store the system menu in hMenu
+        hMenu = GetSystemMenu(TargetForm.Handle, False)
 
         'Call function to remove item from menu
-        RemoveMenu(lHwnd, CInt(MenuToRemove), MF_BYPOSITION)
+        RemoveMenu(hMenu, MenuToRemove, MF_BYPOSITION)
 
         'Also need to remove the separator or disable maximize or minimize button
         Select Case MenuToRemove
             Case RemoveMenuEnum.rmClose
                 'Also need to remove the separator above the close option
-                RemoveMenu(lHwnd, 5, MF_BYPOSITION)
+                RemoveMenu(hMenu, RemoveMenuEnum.rmSep, MF_BYPOSITION)
 
             ' Removing the menu entry leaves the title-bar button in place; the window style bit
             ' is what hides or disables it.
@@ -86,15 +86,15 @@ Module modSysMenu
                 If MenuToRemove = RemoveMenuEnum.rmMaximize Then
                     ' The mask clears only the maximize-box style bit (&H10000), e.g. &H16CF0000
                     ' becomes &H16CE0000; all other style bits are kept.
-                    lReturnValue = lWindowStyle And MAXIMIZE_BUTTON
+                    lNewStyle = lWindowStyle And MAXIMIZE_BUTTON
                 Else
                     ' The mask clears only the minimize-box style bit (&H20000) and keeps all
                     ' other style bits.
-                    lReturnValue = lWindowStyle And MINIMIZE_BUTTON
+                    lNewStyle = lWindowStyle And MINIMIZE_BUTTON
                 End If
 
                 'Set the new window style
-                SetWindowLong(TargetForm.Handle, GWL_STYLE, lReturnValue)
+                SetWindowLong(TargetForm.Handle, GWL_STYLE, lNewStyle)
 
 
             ' The other items need no extra step.
@@ -108,22 +108,22 @@ Module modSysMenu
     '*     Call: VBModifyCloseButton(frmMain, ButtonOption.MF_GRAYED)
     '****************************************************************************************
     '* PARAMETERS:
-    '*     TargerForm - the parent form
+    '*     TargetForm - the parent form
     '*     Choice - 0=enable, 1=gray x; 2=disable - sets/resets the parent form's close button(X)
     '****************************************************************************************
     '* RETURNS:
     '*             No return value
     '****************************************************************************************
 
-    Public Sub VBModifyCloseButton(ByVal TargerForm As Form, ByVal Choice As ButtonOption)
+    Public Sub VBModifyCloseButton(ByVal TargetForm As Form, ByVal Choice As ButtonOption)
         Dim Result As Integer
-        Dim lHwnd As IntPtr
+        Dim hMenu As IntPtr
 
-        'Store the system menu in lHwnd
-        lHwnd = GetSystemMenu(TargerForm.Handle, False)
+        'Store the system menu in hMenu
+        hMenu = GetSystemMenu(TargetForm.Handle, False)
 
         'Set the choice - enabled=0; grayed=1; disabled=2
-        Result = EnableMenuItem(lHwnd, SC_CLOSE, CInt(Choice))
+        Result = EnableMenuItem(hMenu, SC_CLOSE, Choice)
     End Sub
 
     '* DESCRIPTION: Adds a new menu item to system menu
@@ -137,25 +137,25 @@ Module modSysMenu
     '*             The value of the new item
     '****************************************************************************************
     Public Function VBAppendMenuItem(ByVal TargetForm As Form, ByVal ItemToAppend As String) As Integer
-        Dim lHwnd As IntPtr
+        Dim hMenu As IntPtr
 
         'Start the function
         'All custom menu item IDs must be > 1000 and < 65535
         VBAppendMenuItem = 0
 
-        'Now, store the system menu in lHwnd
-        lHwnd = GetSystemMenu(TargetForm.Handle, False)
+        'Now, store the system menu in hMenu
+        hMenu = GetSystemMenu(TargetForm.Handle, False)
 
 
         'If we have a valid Hwnd...
-        If CInt(lHwnd) <> 0 Then
+        If CInt(hMenu) <> 0 Then
             'Add the menu item
-            Call AppendMenu(lHwnd, MF_STRING, 2000 + CurrentID, ItemToAppend)
+            Call AppendMenu(hMenu, MF_STRING, SCOFFSET + CurrentID, ItemToAppend)
             CurrentID = CurrentID + 1
             'Redraw the title bar
             Call DrawMenuBar(TargetForm.Handle.ToInt32)
             'Set the function return value
-            VBAppendMenuItem = 2000 + CurrentID - 1
+            VBAppendMenuItem = SCOFFSET + CurrentID - 1
         End If
 
     End Function
