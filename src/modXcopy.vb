@@ -122,7 +122,6 @@ Module modXcopy
                           Optional ByVal OrProcess As Boolean = False) As Integer
 
         NT = IsNT()
-        Dim re As Integer 'Result code
         Dim s1 As Integer 'search pointer
         Dim s2 As Integer 'search pointer
         Dim s3 As Integer 'search pointer
@@ -130,7 +129,7 @@ Module modXcopy
         Dim ssp As String 'Source path 
         Dim EndTime As Date 'time process completed
         Dim EndMsg As String 'Summary appended to the end log line
-        'A: Process and verify source and destination paths
+        'Process and verify source and destination paths
         'Temporary. Will be removed if/when the upgrade is accepted
         If Right(SrcPath, 1) = ":" Then SrcPath = AddSlash(SrcPath)
 
@@ -178,10 +177,7 @@ Module modXcopy
             End If
         End If
 
-        With frmXcopy
-            Dim msg As String = " XCPY from " & SrcPath & " to " & DstPath
-            LogHead = msg & " at: "
-        End With ' Form
+        LogHead = " XCPY from " & SrcPath & " to " & DstPath & " at: "
         ' Start new log file
         StartTime = Now()
         LogDataAdd("Begin" & LogHead & StartTime)
@@ -243,7 +239,7 @@ Module modXcopy
         SizeAccum = 0
         SizeCopied = 0
 
-        '5: Check for network drives and add M: drivespecs if needed.
+        'Check for network drives and add M: drivespecs if needed.
         'First, make source temp "slash" change. re: Leg. Source && Destination must behave the same.
         TempSrc = Nothing
         TempDst = Nothing
@@ -260,10 +256,10 @@ Module modXcopy
         End If
         If Len(TempSrc) Then 'check for network source path
             't = 15 Replaced due to Codeplex Bug #01
-            Dim BadConnect As Boolean = ConnectNetDrive(TempSrc, ssp)
+            Dim Connected As Boolean = ConnectNetDrive(TempSrc, ssp)
             ' When ConnectNetDrive returns True the letter is kept so ExitXcopy disconnects it
             ' later. Otherwise TempSrc is cleared and nothing is released.
-            If BadConnect Then
+            If Connected Then
                 ssp = GetDriveFromNetPath(ssp)  ' Switch to network drspec.
             Else
                 TempSrc = Nothing
@@ -287,7 +283,7 @@ Module modXcopy
         s3 = InStr(1, ssp, "?")
         'Preliminary code to analyze filespec for errors.
         If (s3 > 0 And s3 < s1) Or (s2 > 0 And s2 < s1) Then
-            '6: Check for valid path name
+            'Check for valid path name
             ExitXcopy()
             CntrMsgBox(frmXcopy, "Source Path cannot have wildcards below the last slash" & vbCrLf & _
                        "Reference: " & SrcPath, _
@@ -303,7 +299,7 @@ Module modXcopy
         End If
         ' A file pattern after the last slash, such as "C:\data\*.txt", is checked by its folder.
         If Not File.Exists(ssp) And Not Directory.Exists(If(s2 Or s3, Left(ssp, s1), ssp)) Then
-            '6: Check for valid path name
+            'Check for valid path name
             ExitXcopy()
             CntrMsgBox(frmXcopy, "Source spec for " & SrcPath & " cannot be found", _
                        MsgBoxStyle.Information, Nothing)
@@ -322,8 +318,8 @@ Module modXcopy
         'Attempt to reconnect if we are not a directory shtare.
         If Len(TempDst) Then
             't = 15 Replaced due to Codeplex Bug #01
-            Dim Errval As Boolean = ConnectNetDrive(TempDst, dsp)
-            If Errval Then
+            Dim Connected As Boolean = ConnectNetDrive(TempDst, dsp)
+            If Connected Then
                 dsp = GetDriveFromNetPath(dsp) ' Switch to network drspec.
             Else
                 TempDst = Nothing
@@ -343,7 +339,7 @@ Module modXcopy
         'The preceeding code guarantees that if destination directory exists and has a slash 
         'that it is not a network directory. 
         'Valid path. verify that the destination path is a directory and attempt to create it.
-        If File.Exists(dsp) Then '7:Check for invalid filename or path name
+        If File.Exists(dsp) Then 'Check for invalid filename or path name
             LogDataAdd("  --Error: Destination path is not a directory: " & DstPath)
             ExitXcopy()
             CntrMsgBox(frmXcopy, "Destination path is not a directory: " & DstPath, _
@@ -369,7 +365,7 @@ Module modXcopy
 
         End If
 
-        '8: We can now move the data.
+        'We can now move the data.
         With frmXcopy
             .lblStatus.Text = "Accumulating data for processing..."
 
@@ -487,25 +483,20 @@ Module modXcopy
         If Len(LogFile) Then
             ' Cleared so a stale error is not attached to the next log line.
             Err.Clear() 'clear error register.
-            ' Comparing Count to Nothing means comparing it to 0, so an empty queue writes no
-            ' file.
-            If Not LogData.Count = Nothing Then
+            ' An empty queue writes no file.
+            If Not LogData.Count = 0 Then
                 Try
                     Using mfile As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(LogFile, AppendLog)
-                        Dim LogArray As Queue(Of System.String)
-                        ' LogArray refers to the same queue, so dequeuing here empties LogData itself.
-                        LogArray = LogData
-                        While LogArray.Count <> Nothing
-                            mfile.WriteLine(LogArray.Dequeue())
+                        While LogData.Count <> 0
+                            mfile.WriteLine(LogData.Dequeue())
                         End While
-                        LogArray = Nothing
                     End Using
                 Catch
                     LogDataAdd("  --Error. Could not create log file: " & LogFile)
                     CntrMsgBox(frmXcopy, "Could not create log file: " & LogFile, MsgBoxStyle.Exclamation, "Log File Error")
                 End Try
                 'LogData can be retained here - just collect it, but it will be lost if the log is not saved.
-                If Err.Number = Nothing Then frmXcopy.btnViewLog.Visible = File.Exists(LogFile)
+                If Err.Number = 0 Then frmXcopy.btnViewLog.Visible = File.Exists(LogFile)
                 Err.Clear()
             End If
         End If
@@ -518,7 +509,7 @@ Module modXcopy
         frmXcopy.lblMBytesV.Text = FormatKB(SizeAccum, False)
         frmXcopy.ToolTip1.SetToolTip(frmXcopy.lblMBytesV, "Total data size copied")
 
-        '9: Exit function
+        'Exit function
         ExitXcopy()
         Return frmXcopy.ErrCnt 'Exit process
     End Function
@@ -581,7 +572,6 @@ Module modXcopy
         Dim spec As String = "*.*"
         Dim fda As Integer 'File/folder attribute variable
         Dim slash As Integer 'Pointer to slash position
-        Dim newPath As String 'Used to store new dest path
         If Cancel Then Exit Sub
 
         ' Add data/reference to stacks (queue)
@@ -591,7 +581,6 @@ Module modXcopy
         ' every later folder lands in the wrong place.
         Dim FolderNewDest As New Queue(Of String)
         Dim FileQueue As New Queue(Of String)
-        Dim DirArray() As String
         Dim FileArray() As String
         Dim FileSize As Int64
         Dim addcond As Boolean
@@ -1011,19 +1000,18 @@ Module modXcopy
             .Text = src
             .Refresh()
         End With
-        Dim pname = frmXcopy
-        With pname.ToolTip1
-            .SetToolTip(pname.lblStatus, src)
+        With frmXcopy.ToolTip1
+            .SetToolTip(frmXcopy.lblStatus, src)
         End With
         Dim msg As String = Nothing
-        If pname.WindowState = FormWindowState.Minimized Then
-            msg = "Xcpy" & " [" & pname.lblPcent.Text & "] from " & pname.txtFrom.Text
+        If frmXcopy.WindowState = FormWindowState.Minimized Then
+            msg = "Xcpy" & " [" & frmXcopy.lblPcent.Text & "] from " & frmXcopy.txtFrom.Text
         Else
             msg = "XCPY " & GetAppVersion()
         End If
-        If pname.Text <> msg Then
-            pname.Text = msg
-            pname.Refresh()
+        If frmXcopy.Text <> msg Then
+            frmXcopy.Text = msg
+            frmXcopy.Refresh()
         End If
 
         'Yield to other processes for pause function.
@@ -1034,11 +1022,11 @@ Module modXcopy
         LogDataAdd("Copying File: " & Chr(34) & src & Chr(34) & " TO: " & Chr(34) & newdst & Chr(34))
         Dim re As Integer
         If NT Then 'Windows N.T. only
-            Dim z As CopyFileCallbackDelegate = AddressOf CopyFileCallback
-            Dim Temp As Long = 0
+            Dim Callback As CopyFileCallbackDelegate = AddressOf CopyFileCallback
+            Dim CallbackData As Long = 0
             ' Copy flags of 0 leave COPY_FILE_FAIL_IF_EXISTS unset, so an existing destination
             ' file is overwritten.
-            re = CopyFileEx(src, newdst, z, Temp, CopyCancel, _
+            re = CopyFileEx(src, newdst, Callback, CallbackData, CopyCancel, _
                             0)
         Else ' Windows 9x only
             re = CopyFileA(src, newdst, 0) '0=overwrite file if exists
@@ -1073,25 +1061,22 @@ Module modXcopy
                 If .chkRstArchive.Checked Then
                     Dim Flag As Integer = 0
                     Dim fa As Integer = GetAttr(src)
-                    Dim e1, e2 As Exception
                     If fa And vbArchive Then
                         'Remove archive flag from source file
-                        fa -= 32
+                        fa -= vbArchive
                         Try
                             SetAttr(src, fa)
-                        Catch ex As Exception
-                            e1 = ex
+                        Catch
                             Flag = 1
                         End Try
                         'Remove archive flag from destination file
                         If File.Exists(newdst) Then
                             fa = GetAttr(newdst)
                             If fa And vbArchive Then
-                                fa -= 32
+                                fa -= vbArchive
                                 Try
                                     SetAttr(newdst, fa)
-                                Catch ex As Exception
-                                    e2 = ex
+                                Catch
                                     Flag += 2
                                 End Try
                             End If
@@ -1287,29 +1272,28 @@ Module modXcopy
         'If stream or first pass, reset variables before play
         Dim src As String
         Select Case dwCallbackReason
-            ' Reason 1 is CALLBACK_STREAM_SWITCH, sent before the first chunk of each stream; the
-            ' animation state restarts.
-            Case Is = 1 'Stream switch or first pass call.
+            ' Sent before the first chunk of each stream; the animation state restarts.
+            Case CALLBACK_STREAM_SWITCH 'Stream switch or first pass call.
 
                 CopyDirection = True
                 CopyCntr = 0
                 CopyMask = 1
                 Exit Function
-            Case Is = 0 ' CALLBACK_CHUNK
+            Case CALLBACK_CHUNK_FINISHED
                 With frmXcopy.lblStatus
                     src = RTrim(.Text)
                     ' A status not ending in "." means CopyFile has just written a new file name,
                     ' so the dots start growing again.
                     If Not Right(src, 1) = "." Then
                         CopyDirection = True
-                        CopyCntr = Nothing
+                        CopyCntr = 0
                     End If
                     If CopyDirection Then 'Expand string
                         CopyMask += 1
                         ' One dot is added per 31 chunk callbacks, up to 10. After that one
                         ' character is removed per 31 callbacks until no dot is left.
                         If (CopyMask Mod 31) = 0 Then 'Increment
-                            CopyMask = Nothing
+                            CopyMask = 0
                             CopyCntr += 1
                             If CopyCntr = 10 Then CopyDirection = False
                             .Text = src & ". "
@@ -1318,7 +1302,7 @@ Module modXcopy
                     Else 'Contract string
                         CopyMask += 1
                         If (CopyMask Mod 31) = 0 Then 'increment
-                            CopyMask = Nothing
+                            CopyMask = 0
                             .Text = Left(src, Len(src) - 1) & " "
                             Application.DoEvents()
                         End If
