@@ -46,15 +46,14 @@ Module modBrowsePath
         PrintFilePath = ShellPath(hwndParent, "print", Path)
     End Function
     Public Function FindFilePath(ByVal hwndParent As IntPtr, ByVal Path As String) As Boolean
-        Dim Pathz As String
-        Pathz = Trim(Path)
+        Dim FolderPath As String
+        FolderPath = Trim(Path)
         ' The trailing backslash makes "find" treat the path as a folder.
-        If Right(Pathz, 1) <> "\" Then Pathz = Pathz & "\"
-        FindFilePath = ShellPath(hwndParent, "find", Pathz)
+        If Right(FolderPath, 1) <> "\" Then FolderPath = FolderPath & "\"
+        FindFilePath = ShellPath(hwndParent, "find", FolderPath)
     End Function
     Private Function ShellPath(ByVal hwnd As IntPtr, ByVal Cmd As String, ByVal Path As String) As Boolean
         Dim info As New SHELLEXECUTEINFO
-        info = New SHELLEXECUTEINFO
         ' cbSize must equal the marshaled size, or ShellExecuteEx rejects the structure.
         info.cbSize = Marshal.SizeOf(info)
         ' A Nothing verb, as passed by ShellApp, runs the file's default action.

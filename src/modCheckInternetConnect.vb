@@ -22,27 +22,27 @@ Module modCheckInternetConnect
         (ByVal sb As String, ByVal length As Int32) As Int32
 
     Public Function CheckInternetConnect() As Boolean
-        Dim imCSCI As EIGCInternetConnectionState
-        Return InternetConnected(imCSCI)
+        Dim ConnectionState As EIGCInternetConnectionState
+        Return InternetConnected(ConnectionState)
     End Function
 
     Public Function GetInternetConnectType() As Integer
-        Dim imCSCI As EIGCInternetConnectionState
-        Dim iGCT As Integer
+        Dim ConnectionState As EIGCInternetConnectionState
+        Dim ConnectType As Integer
 
-        iGCT = 0
-        If InternetConnected(imCSCI) Then
+        ConnectType = 0
+        If InternetConnected(ConnectionState) Then
             ' The &H77 mask keeps every listed flag except MODEM_BUSY (&H8). Example: &H1A (RAS,
             ' busy, LAN) becomes &H12.
-            iGCT = CInt(imCSCI) And &H77
+            ConnectType = CInt(ConnectionState) And &H77
         End If
-        Return iGCT
+        Return ConnectType
     End Function
 
     Public Function GetInternetConnectName() As String
-        Dim imCSCI As EIGCInternetConnectionState
+        Dim ConnectionState As EIGCInternetConnectionState
         Dim sName As String = Nothing
-        If InternetConnected(imCSCI, sName) Then Return sName
+        If InternetConnected(ConnectionState, sName) Then Return sName
         Return Nothing
     End Function
 

@@ -12,19 +12,18 @@ Module modExpandEnvStrings
     Public Function ExpandEnvStrings(ByVal src As String) As String
 
         Dim DestString As String
-        Dim FirstGoodByte As Integer
-        Dim ReturnValue As Integer
+        Dim NullPos As Integer
 
         ' Fixed 500-character buffer. An empty or all-blank src returns Nothing.
         DestString = New String(Char.MinValue, 500)
         src = Trim$(src)
         If Len(src) <> 0 Then
-            ReturnValue = ExpandEnvironmentStrings(src, DestString, _
+            ExpandEnvironmentStrings(src, DestString, _
                 Len(DestString))
             ' Look for the string terminator
-            FirstGoodByte = InStr(1, DestString, vbNullChar)
+            NullPos = InStr(1, DestString, vbNullChar)
             ' A terminator at position 1 means an empty expansion, so Nothing is returned.
-            If FirstGoodByte > 1 And FirstGoodByte <= Len(DestString) Then Return Left$(DestString, FirstGoodByte - 1)
+            If NullPos > 1 And NullPos <= Len(DestString) Then Return Left$(DestString, NullPos - 1)
         End If
 
         Return Nothing

@@ -24,10 +24,10 @@ Module modGetFileAndDirData
     End Function
 
     Public Function GetDriveName(ByVal Path As String) As String
-        Dim DriveName As IO.DriveInfo
+        Dim Drive As IO.DriveInfo
         ' Name is the root with a trailing backslash. Example: "C:\a\b" gives "C:\".
-        DriveName = New IO.DriveInfo(Path)
-        Return DriveName.Name
+        Drive = New IO.DriveInfo(Path)
+        Return Drive.Name
     End Function
 
 End Module

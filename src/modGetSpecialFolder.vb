@@ -79,15 +79,15 @@ Module modGetSpecialFolder
     Public Function GetSpecialFolder(ByRef fldr As String) As String
         Dim path As String
         path = Nothing
-        Dim FolderPath As IWshRuntimeLibrary.WshShell
-        FolderPath = New IWshRuntimeLibrary.WshShellClass
+        Dim oShell As IWshRuntimeLibrary.WshShell
+        oShell = New IWshRuntimeLibrary.WshShellClass
 
         Select Case LCase(Trim(fldr))
             Case "allusersdesktop"
                 ' Item takes its index as an Object, so the name is held in an Object variable
                 ' first.
                 Dim specFldr As Object = "AllUsersDesktop"
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
                 ' If WSH returns nothing, the current user's folder is used instead, so the caller
                 ' cannot tell it from the per-user path.
                 If Len(path) = 0 Then
@@ -95,19 +95,19 @@ Module modGetSpecialFolder
                 End If
             Case "allusersstartmenu"
                 Dim specFldr As Object = "AllUsersStartMenu"
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
                 If Len(path) = 0 Then
                     path = Environment.GetFolderPath(System.Environment.SpecialFolder.StartMenu)
                 End If
             Case "allusersprograms"
                 Dim specFldr As Object = "AllUsersPrograms"
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
                 If Len(path) = 0 Then
                     path = Environment.GetFolderPath(System.Environment.SpecialFolder.Programs)
                 End If
             Case "allusersstartup"
                 Dim specFldr As Object = "AllUsersStartup"
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
                 If Len(path) = 0 Then
                     path = Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
                 End If
@@ -122,7 +122,7 @@ Module modGetSpecialFolder
             ' Fonts, NetHood and PrintHood come only from WSH and have no .NET fallback.
             Case "fonts"
                 Dim specFldr As Object = "Fonts"
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
             Case "history"
                 path = Environment.GetFolderPath(System.Environment.SpecialFolder.History)
             Case "mydocuments"
@@ -133,10 +133,10 @@ Module modGetSpecialFolder
                 path = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
             Case "nethood"
                 Dim specFldr As Object = "NetHood"
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
             Case "printhood"
                 Dim specFldr As Object = "PrintHood"
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
             Case "programfiles"
                 path = Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles)
             Case "programs"
@@ -164,10 +164,10 @@ Module modGetSpecialFolder
                 End If
             Case Else
                 Dim specFldr As Object = Trim(fldr)
-                path = CStr(CType(FolderPath.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
+                path = CStr(CType(oShell.SpecialFolders, IWshRuntimeLibrary.IWshCollection).Item(specFldr))
         End Select
         ' This only drops the reference; the COM object is released when it is collected.
-        FolderPath = Nothing
+        oShell = Nothing
         Return path
     End Function
 

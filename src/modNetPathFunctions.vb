@@ -47,7 +47,7 @@ Module modNetPathFunctions
         Dim NetDrv As String
         Dim buf As String
         Dim tmpComputerName As String
-        Dim Wn2 As Integer
+        Dim NullPos As Integer
         Dim OtherData As String
         Dim bufLen As Integer
 
@@ -88,9 +88,9 @@ Module modNetPathFunctions
                     ' The return code is ignored. A failed lookup leaves the buffer as spaces,
                     ' which trims to empty and is then treated as a local drive.
                     WNetGetConnection(NetDrv, buf, bufLen)
-                    Wn2 = InStr(1, buf, Chr(0))
-                    If Wn2 Then
-                        buf = Left(buf, Wn2 - 1)
+                    NullPos = InStr(1, buf, Chr(0))
+                    If NullPos Then
+                        buf = Left(buf, NullPos - 1)
                     Else
                         buf = Trim(buf)
                     End If
@@ -146,8 +146,6 @@ Module modNetPathFunctions
         Dim j As Integer
         Dim conn As String
         Dim N As NETRESOURCE
-        Dim tmp As String
-        Dim tmp2 As String
 
         'get the drive letter
         ld = UCase(Left(LocalDrive, 1))
@@ -199,13 +197,10 @@ Module modNetPathFunctions
         N.lpProvider = vbNullString
         N.lpLocalName = ld
         N.lpRemoteName = conn
-        N.lpProvider = vbNullString
-        tmp = vbNullString
-        tmp2 = vbNullString
 
         ' A null password and user name make WNetAddConnection2 use the current user's
         ' credentials. Only a return of 0 counts as success.
-        ConnectNetDrive = (WNetAddConnection2(N, tmp, tmp2, CONNECT_UPDATE_PROFILE) = 0)
+        ConnectNetDrive = (WNetAddConnection2(N, vbNullString, vbNullString, CONNECT_UPDATE_PROFILE) = 0)
     End Function
 
     Public Function DisconnectNetDrive(ByVal LocalDrive As String) As Boolean
