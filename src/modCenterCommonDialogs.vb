@@ -340,11 +340,6 @@ Module modCenterCommonDialogs
 		CdlgUseDevModeCopies = &H40000
 	End Enum
 	
-	Public Function VarPtr(ByVal o As Object) As Integer
-		Dim h As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(o, System.Runtime.InteropServices.GCHandleType.Pinned)
-		VarPtr = h.AddrOfPinnedObject.ToInt32
-		h.Free()
-	End Function
 	''' <summary>
 	''' Shows the Open dialog, always with OFS_FILE_OPEN_FLAGS, and returns the chosen directory and
 	''' names. A caller's earlier flags are overwritten.
